@@ -224,8 +224,8 @@ Public Class Colors
 
                         '* Remove tabs and double spaces
                         For ln = 1 To 10
-                            colorLine = Trim(Replace(colorLine, ControlChars.Tab, " "))
-                            colorLine = Replace(colorLine, "  ", " ")
+                            colorLine = Trim(Strings.Replace(colorLine, ControlChars.Tab, " "))
+                            colorLine = Strings.Replace(colorLine, "  ", " ")
                         Next
 
                         If Not colorLine Is Nothing Then

@@ -33,14 +33,14 @@ Module Common
     Friend _printTotals As DataTable
     Friend _country As String
     Friend _userRegPath As Object = "HKEY_CURRENT_USER\Software\TAB Products\MELTELIONextGen\"
-    Friend _localDataPath As String = Path.GetTempPath & "MELTELIO\"
+    Friend _localDataPath As String = Path.Combine(Path.GetTempPath, "MELTELIO") & Path.DirectorySeparatorChar
     Friend _service As MelteLio.ActiveX.ServiceReference1.Service1Client
     ''' <summary>
     ''' Returns a client that reported itself available, or Nothing when both routes fail, so
     ''' callers must check for Nothing.
     ''' </summary>
     Public Function GetMelteLioService()
-        Dim endpoint As New EndpointAddress("http://labelservice.example/Service1.svc")
+        Dim endpoint As New EndpointAddress(ReadSetting("ServiceAddress", "http://labelservice.example/Service1.svc"))
         ' Windows credentials travel over plain HTTP, with no transport encryption.
         Dim binding As New BasicHttpBinding(BasicHttpSecurityMode.TransportCredentialOnly)
         ' Replies or strings over 1,000,000 bytes or characters are rejected by WCF.

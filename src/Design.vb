@@ -555,7 +555,7 @@ Public Class Design
     End Sub
     Private Sub DataGridView1_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellValueChanged
 
-        LabelWorkSpace1.ChangedColIndex = DataGridView1.CurrentCell.ColumnIndex
+        LabelWorkSpace1.ChangedColIndex = e.ColumnIndex
 
         _dataChanged = True
         DrawTotals()

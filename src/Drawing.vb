@@ -44,10 +44,10 @@ Public Class Drawing
     'Draw a line
     _elementGraphics.DrawLine( _
       New Pen(Color.Black, _element.Spec("BorderWidth") * 2), _
-      _element.Spec("Left") * 2, _
-      _element.Spec("Top") * 2, _
-      _element.Spec("Left") * 2, _
-      _element.Spec("Top") * 2 + _element.Spec("Height") * 2)
+      _element.Spec("BorderWidth") * 2, _
+      0, _
+      _element.Spec("BorderWidth") * 2, _
+      _element.Spec("Height") * 2)
   End Sub
   ''' <summary>
   ''' The surface is the doubled size plus the doubled border on each side. For example, Width 100,
@@ -55,13 +55,13 @@ Public Class Drawing
   ''' </summary>
   Private Sub CreateGraphicsSurface()
     If _element.Spec("Width") * 2 > 0 And _element.Spec("Height") * 2 > 0 Then
-      _elementBitMap = New Bitmap(_element.Spec("Width") * 2 + _
-                                  _element.Spec("BorderWidth") * 2 * 2, _
-                                  _element.Spec("Height") * 2 + _
-                                  _element.Spec("BorderWidth") * 2 * 2)
+      _elementBitMap = New Bitmap(CInt(_element.Spec("Width") * 2 + _
+                                  _element.Spec("BorderWidth") * 2 * 2), _
+                                  CInt(_element.Spec("Height") * 2 + _
+                                  _element.Spec("BorderWidth") * 2 * 2))
     ElseIf _element.Spec("ElementType") = "line" Then
-      _elementBitMap = New Bitmap(_element.Spec("BorderWidth") * 2 * 2, _
-                                  _element.Spec("Height") * 2)
+      _elementBitMap = New Bitmap(CInt(_element.Spec("BorderWidth") * 2 * 2), _
+                                  CInt(_element.Spec("Height") * 2))
     Else
       ' This overwrites Width in the spec, so every later step sees Width 100 while Height keeps
       ' its original value.

@@ -334,7 +334,7 @@ Public Class LabelPrint
 
     If target = "preview" Then
       Dim labelFont As New Font("Arial", 8, FontStyle.Bold, GraphicsUnit.Pixel)
-      g.TextRenderingHint = Drawing.Text.TextRenderingHint.ClearTypeGridFit
+      g.TextRenderingHint = TextRenderingHint.ClearTypeGridFit
       g.DrawString(String.Concat("MELTELIO® ", IIf(_stock("Laser"), "Laser Labels", "Inkjet Labels").ToString(), " Model No. ", _stock("ModelNo").ToString()), labelFont, Brushes.Black, 35, 0)
     End If
   End Sub

@@ -1,0 +1,24 @@
+''' <summary>
+''' Staff pick the customer account to work with: the rows of j (CustomerID, AccountNo,
+''' CompanyName) are listed and OK keeps the chosen CustomerID.
+''' </summary>
+Public Class Customers
+    Public j As DataTable
+    Public SelectedCustomerID As Integer
+
+    Private Sub Customers_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        DataGridView1.DataSource = j
+    End Sub
+
+    Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click, DataGridView1.CellDoubleClick
+        If DataGridView1.CurrentRow Is Nothing Then Exit Sub
+        SelectedCustomerID = DataGridView1.CurrentRow.Cells("CustomerID").Value
+        Me.DialogResult = Windows.Forms.DialogResult.OK
+        Me.Close()
+    End Sub
+
+    Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
+        Me.DialogResult = Windows.Forms.DialogResult.Cancel
+        Me.Close()
+    End Sub
+End Class

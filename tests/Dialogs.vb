@@ -24,14 +24,17 @@ Module Dialogs
 
     Private Sub Tick() Handles _timer.Tick
         If _answers.Count = 0 Then Exit Sub
-        For Each form As Form In Application.OpenForms.Cast(Of Form).ToList
+        ' The newest window first: the one a modal message box sits on may have the same button.
+        For Each form As Form In Application.OpenForms.Cast(Of Form).Reverse.ToList
             Dim button As Button = Buttons(form).FirstOrDefault(Function(b) b.Text.Replace("&", "") = _answers.Peek)
             If button IsNot Nothing AndAlso form.Visible Then
                 ' Mono's message box draws its text, which it keeps in a field.
                 Dim text As FieldInfo = form.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                 Seen.Add(If(text Is Nothing, form.Text, text.GetValue(form)))
                 _answers.Dequeue()
+                _timer.Stop()
                 button.PerformClick()
+                _timer.Start()
                 Exit Sub
             End If
         Next

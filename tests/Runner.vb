@@ -32,6 +32,9 @@ Module Runner
                         Console.WriteLine("FAIL " & type.Name & "." & test.Name & ": " & ex.InnerException.ToString)
                     Finally
                         Dialogs.Clear()
+                        For Each form As Form In Application.OpenForms.Cast(Of Form).ToList
+                            form.Dispose()
+                        Next
                     End Try
                 Next
             Next
@@ -55,5 +58,33 @@ Module Runner
 
     Friend Sub Equal(ByVal expected As Object, ByVal actual As Object, ByVal what As String)
         If Not Object.Equals(expected, actual) Then Throw New Exception(what & ": expected <" & CStr(expected) & "> but was <" & CStr(actual) & ">")
+    End Sub
+End Module
+
+''' <summary>Signs in the way the host does and shows the control in a window.</summary>
+Module Session
+    Friend Function SignIn(ByVal contactID As Integer, ByVal customerID As Integer, Optional ByVal country As Integer = 1) As Crumbs
+        Dim crumbs As New Crumbs
+        crumbs.Key0 = country
+        crumbs.Key1 = contactID * 6654
+        crumbs.Key2 = customerID * contactID
+        Dim page As New Form With {.ClientSize = New Size(1008, 725)}
+        page.Controls.Add(crumbs)
+        page.Show()
+        Pump(100)
+        Return crumbs
+    End Function
+
+    Friend Sub SignOut(ByVal crumbs As Crumbs)
+        crumbs.FindForm.Dispose()
+    End Sub
+
+    Friend Function SplashOf(ByVal crumbs As Crumbs) As LabelSplash
+        Return crumbs.Controls.OfType(Of LabelSplash).Single
+    End Function
+
+    ''' <summary>Raises a control's event the way WinForms does, through its On... method.</summary>
+    Friend Sub Raise(ByVal control As Object, ByVal method As String, ByVal e As EventArgs)
+        control.GetType.GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(control, New Object() {e})
     End Sub
 End Module

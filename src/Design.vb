@@ -836,10 +836,11 @@ Public Class Design
     Private Sub chkPrintAll_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkPrintAll.CheckedChanged
         _shift = 0
         For Each row As DataGridViewRow In DataGridView1.Rows
-            ' CInt(True) is -1 in VB, so checking "Print All" tags every row -1 (selected) and
-            ' unchecking tags it 0. Row.Tag = -1 is the print-selection marker that
-            ' CountRowsToPrint, RowPostPaint and the header clicks all test for.
-            row.Tag = CInt(chkPrintAll.Checked)
+            ' CInt(True) is -1 in VB, so checking "Print All" tags every data row -1 (selected)
+            ' and unchecking tags it 0; the new-row placeholder is not a label. Row.Tag = -1 is the
+            ' print-selection marker that CountRowsToPrint, RowPostPaint and the header clicks all
+            ' test for.
+            If Not row.IsNewRow Then row.Tag = CInt(chkPrintAll.Checked)
         Next
         DataGridView1.Invalidate()
         DrawTotals()

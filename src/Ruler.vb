@@ -23,7 +23,6 @@ Public Class Ruler
         End Get
         Set(ByVal value As OrientationEnum)
             _orientation = value
-            Me.Invalidate()
         End Set
     End Property
 

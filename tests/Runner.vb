@@ -23,6 +23,8 @@ Module Runner
         Try
             For Each type As Type In GetType(Runner).Assembly.GetTypes.Where(Function(t) t.Name.EndsWith("Tests")).OrderBy(Function(t) t.Name)
                 For Each test As MethodInfo In type.GetMethods(BindingFlags.Public Or BindingFlags.Static Or BindingFlags.DeclaredOnly)
+                    ' A second argument runs only the tests whose names contain it.
+                    If args.Length > 1 AndAlso Not (type.Name & "." & test.Name).Contains(args(1)) Then Continue For
                     Try
                         test.Invoke(Nothing, Nothing)
                         passed += 1
@@ -57,7 +59,7 @@ Module Runner
     End Sub
 
     Friend Sub Equal(ByVal expected As Object, ByVal actual As Object, ByVal what As String)
-        If Not Object.Equals(expected, actual) Then Throw New Exception(what & ": expected <" & CStr(expected) & "> but was <" & CStr(actual) & ">")
+        If Not Object.Equals(expected, actual) Then Throw New Exception(String.Format("{0}: expected <{1}> but was <{2}>", what, expected, actual))
     End Sub
 End Module
 

@@ -47,7 +47,6 @@ Public Class LabelPrint
     _activeSheet = Nothing
     _document = Nothing
     _labelImages = Nothing
-    Me.Dispose()
     GC.Collect()
 
   End Sub

@@ -35,3 +35,30 @@ Module StartTests
         End Try
     End Sub
 End Module
+
+''' <summary>Job 16: linked label data (Key4) and the partner start (Key3).</summary>
+Module LinkedDataTests
+    Public Sub LinkedLabelDataFillsTheGridAndThePartnerStartHasNoCatalogs()
+        Dim xml As String = Path.Combine(Path.GetTempPath, "labeldata.xml")
+        File.WriteAllText(xml, "<LabelData><LabelData><Client>ADAMS</Client><Matter>1</Matter></LabelData>" & _
+                               "<LabelData><Client>BAKER</Client><Matter>2</Matter></LabelData></LabelData>")
+        Dim crumbs As New Crumbs
+        crumbs.Key0 = 1
+        crumbs.Key1 = 5 * 6654
+        crumbs.Key2 = 1002 * 5
+        crumbs.Key3 = 1
+        crumbs.Key4 = xml
+        Try
+            Dim page As New Form With {.ClientSize = New Size(1008, 725)}
+            page.Controls.Add(crumbs)
+            page.Show()
+            Equal(0, SplashOf(crumbs).panCatalog.Controls.OfType(Of Button).Count, "catalogs from the partner site")
+            Dim design As Design = DesignTests.Open(crumbs, 5)
+            Equal("ADAMS", design.DataGridView1.Rows(0).Cells("Client").Value, "linked data")
+            Equal(2, design.CountRowsToPrint, "linked rows selected for print")
+        Finally
+            Common._labelData = Nothing
+            Common._fromFusion = False
+        End Try
+    End Sub
+End Module

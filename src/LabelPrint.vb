@@ -566,7 +566,6 @@ Public Class LabelPrint
 
     DrawLabelOutlines(e.Graphics, "print")
 
-    e.Graphics.Dispose()
   End Sub
 
   Private Sub panPrintArea_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles panPrintArea.Paint

@@ -2,35 +2,51 @@ Imports System.Reflection
 
 ''' <summary>
 ''' Answers the modal windows the control opens: each answer clicks the button with that text on
-''' the next window that shows one, and the window's message is kept in Seen.
+''' the next window that shows one, and the window's message is kept in Seen. A modal window that
+''' no answer expects is closed after ten seconds and kept in Unexpected, which fails the test.
 ''' </summary>
 Module Dialogs
     Friend Seen As New List(Of String)
+    Friend Unexpected As String
     Private ReadOnly _answers As New Queue(Of String)
+    Private _waited As Integer
     Private WithEvents _timer As New Windows.Forms.Timer With {.Interval = 100}
 
     Friend Sub Answer(ByVal ParamArray buttons() As String)
         For Each button As String In buttons
             _answers.Enqueue(button)
         Next
-        _timer.Start()
     End Sub
 
     Friend Sub Clear()
         _answers.Clear()
         Seen.Clear()
-        _timer.Stop()
+        Unexpected = Nothing
+        _timer.Start()
     End Sub
 
+    Private Function Message(ByVal form As Form) As String
+        ' Mono's message box draws its text, which it keeps in a field.
+        Dim text As FieldInfo = form.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Return If(text Is Nothing, form.Text, text.GetValue(form))
+    End Function
+
     Private Sub Tick() Handles _timer.Tick
-        If _answers.Count = 0 Then Exit Sub
         ' The newest window first: the one a modal message box sits on may have the same button.
-        For Each form As Form In Application.OpenForms.Cast(Of Form).Reverse.ToList
+        Dim forms As List(Of Form) = Application.OpenForms.Cast(Of Form).Reverse.Where(Function(f) f.Visible).ToList
+        If _answers.Count = 0 Then
+            Dim modal As Form = forms.FirstOrDefault(Function(f) f.Modal)
+            _waited = If(modal Is Nothing, 0, _waited + 1)
+            If _waited > 100 Then
+                Unexpected = Message(modal)
+                modal.Close()
+            End If
+            Exit Sub
+        End If
+        For Each form As Form In forms
             Dim button As Button = Buttons(form).FirstOrDefault(Function(b) b.Text.Replace("&", "") = _answers.Peek)
-            If button IsNot Nothing AndAlso form.Visible Then
-                ' Mono's message box draws its text, which it keeps in a field.
-                Dim text As FieldInfo = form.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                Seen.Add(If(text Is Nothing, form.Text, text.GetValue(form)))
+            If button IsNot Nothing Then
+                Seen.Add(Message(form))
                 _answers.Dequeue()
                 _timer.Stop()
                 button.PerformClick()

@@ -5,7 +5,9 @@ Module PaletteTests
     End Function
 
     Public Sub PaletteIsViewedEditedReloadedImportedAndPublished()
-        DesignTests.Open(SignIn(3, 1001), 1)
+        Dim crumbs As Crumbs = SignIn(3, 1001)
+        SplashOf(crumbs).panCatalog.Controls.OfType(Of Button).First(Function(b) b.Text = "My Labels").PerformClick()
+        DesignTests.Open(crumbs, 1)
         Dim dialog As New ColorDialog
         dialog.Show()
         Dim colors As Colors = dialog.Colors1

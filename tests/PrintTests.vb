@@ -16,6 +16,10 @@ Module PrintTests
         print._document.PrintController = sheets
         print.PrintPages()
         Equal(2, sheets.Pages, "sheets for 9 labels")
+        print._document.PrintController = New StandardPrintController
+        Answer("OK", "Yes")
+        print.Print()
+        Equal(9, CInt(Common._printTotals.Rows(0)("Prints")), "printed labels logged against the credits")
         crumbs.butCrumb2.PerformClick()
         Check(print.IsDisposed, "back to step 2 closes the print step")
     End Sub

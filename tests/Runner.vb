@@ -26,14 +26,15 @@ Module Runner
                     ' A second argument runs only the tests whose names contain it.
                     If args.Length > 1 AndAlso Not (type.Name & "." & test.Name).Contains(args(1)) Then Continue For
                     Try
+                        Dialogs.Clear()
                         test.Invoke(Nothing, Nothing)
+                        If Dialogs.Unexpected IsNot Nothing Then Throw New TargetInvocationException(New Exception("unexpected message: " & Dialogs.Unexpected))
                         passed += 1
                         Console.WriteLine("PASS " & type.Name & "." & test.Name)
                     Catch ex As TargetInvocationException
                         failed += 1
                         Console.WriteLine("FAIL " & type.Name & "." & test.Name & ": " & ex.InnerException.ToString)
                     Finally
-                        Dialogs.Clear()
                         For Each form As Form In Application.OpenForms.Cast(Of Form).ToList
                             form.Dispose()
                         Next

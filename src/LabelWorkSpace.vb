@@ -728,12 +728,6 @@ Public Class LabelWorkSpace
 
     End Sub
 
-    Private Sub LabelWorkSpace_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
-        ' Layout is reapplied on every paint, as well as on load and resize, so the rulers and
-        ' panel always track the control's current size.
-        SetupWorkspace()
-    End Sub
-
     Private Sub LabelWorkSpace_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
 
         SetupWorkspace()

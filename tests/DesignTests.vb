@@ -2,6 +2,8 @@
 Module DesignTests
     Friend Function Open(ByVal crumbs As Crumbs, ByVal designID As Integer) As Design
         Raise(SplashOf(crumbs).panLabels.Controls.Find(designID, False)(0), "OnPreviewKeyDown", New PreviewKeyDownEventArgs(Keys.Enter))
+        ' The design step must paint and settle, as it does in the host's message loop.
+        Pump(300)
         Return crumbs.Controls.OfType(Of Design).Single
     End Function
 

@@ -564,28 +564,28 @@ Public Class Design
     Dim _lastRow As Integer = -1
     Private Sub DataGridView1_CurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGridView1.CurrentCellChanged
 
-        If DataGridView1.SelectedCells.Count = 0 Then
+        If DataGridView1.CurrentCell Is Nothing Then
             Exit Sub
         End If
 
-        If DataGridView1.Rows(DataGridView1.SelectedCells(0).RowIndex).IsNewRow Then
+        If DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex).IsNewRow Then
             _lastRow = -1
             LabelWorkSpace1.LabelData(-1, Nothing)
         Else
 
-            If _lastRow <> DataGridView1.SelectedCells(0).RowIndex Then
+            If _lastRow <> DataGridView1.CurrentCell.RowIndex Then
                 ' we just chaged row
-                _lastRow = DataGridView1.SelectedCells(0).RowIndex
+                _lastRow = DataGridView1.CurrentCell.RowIndex
                 ' On a row change ChangedColIndex is reset to -1. While editing, CellValueChanged
                 ' sets it to the edited column instead.
                 LabelWorkSpace1.ChangedColIndex = -1
-                LabelWorkSpace1.LabelData(DataGridView1.SelectedCells(0).RowIndex, DataGridView1.Rows(DataGridView1.SelectedCells(0).RowIndex))
+                LabelWorkSpace1.LabelData(DataGridView1.CurrentCell.RowIndex, DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex))
 
             End If
         End If
 
-        LabelWorkSpace1.LabelData(DataGridView1.SelectedCells(0).RowIndex, DataGridView1.Rows(DataGridView1.SelectedCells(0).RowIndex))
-        _lastRow = DataGridView1.SelectedCells(0).RowIndex
+        LabelWorkSpace1.LabelData(DataGridView1.CurrentCell.RowIndex, DataGridView1.Rows(DataGridView1.CurrentCell.RowIndex))
+        _lastRow = DataGridView1.CurrentCell.RowIndex
 
 
     End Sub

@@ -51,7 +51,10 @@ Module DesignTests
         Equal("00001", grid.Rows(0).Cells("Visit").Value, "auto increment")
         Type("Chart No", "42")
         Equal("00000042", grid.Rows(0).Cells("Chart No").Value, "zero fill")
-        Check(design.LabelWorkSpace1.LabelPanel1.BackgroundImage IsNot Nothing, "preview of the row")
+        ' The angled first name starts at Left 590, baseline 170 (1180, 276 in print pixels).
+        Dim label As Bitmap = design.LabelWorkSpace1.PrintSizeLabelBitmap
+        Dim ink As Integer = (From x In Enumerable.Range(1180, 150), y In Enumerable.Range(276, 90) Where label.GetPixel(x, y).A > 0 AndAlso label.GetPixel(x, y).R < 100).Count
+        Check(ink > 50, "preview shows the first name typed in the row")
         design.txtSearch.Text = "0000004"
         Raise(design.txtSearch, "OnKeyPress", New KeyPressEventArgs(Chr(13)))
         Equal(2, grid.CurrentCell.ColumnIndex, "search finds the chart number")

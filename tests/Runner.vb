@@ -1,5 +1,4 @@
 Imports System.Reflection
-Imports System.Threading
 
 ''' <summary>
 ''' Starts the label service stand-in on free ports with a copy of its data, runs every public

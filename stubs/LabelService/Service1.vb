@@ -7,7 +7,8 @@ Imports System.ServiceModel
 Public Class Service1
     Implements IService1
 
-    Public Shared DeleteKey As String = "YOUR_DELETE_KEY"
+    ' The key the control sends with DeleteDesign.
+    Private Const DeleteKey As String = "YOUR_DELETE_KEY"
 
     Public Function ServiceAvailable() As Boolean Implements IService1.ServiceAvailable
         Return True

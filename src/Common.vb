@@ -40,7 +40,7 @@ Module Common
     ''' callers must check for Nothing.
     ''' </summary>
     Public Function GetMelteLioService()
-        Dim endpoint As New EndpointAddress(ReadSetting("ServiceAddress", "http://labelservice.example/Service1.svc"))
+        Dim endpoint As New EndpointAddress(If(System.Configuration.ConfigurationManager.AppSettings("ServiceAddress"), "http://labelservice.example/Service1.svc"))
         ' Windows credentials travel over plain HTTP, with no transport encryption.
         Dim binding As New BasicHttpBinding(BasicHttpSecurityMode.TransportCredentialOnly)
         ' Replies or strings over 1,000,000 bytes or characters are rejected by WCF.

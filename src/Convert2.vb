@@ -9,7 +9,7 @@ Imports System.Data.SqlClient
 ''' in place.
 ''' </summary>
 Public Class Convert2
-    Private _cn As New SqlClient.SqlConnection(ReadSetting("ConnectionString", "Data Source=203.0.113.10;Initial Catalog=MelteLio;User ID=<db-user>;Password=<db-password>;"))
+    Private _cn As New SqlClient.SqlConnection(If(Configuration.ConfigurationManager.AppSettings("ConnectionString"), "Data Source=203.0.113.10;Initial Catalog=MelteLio;User ID=<db-user>;Password=<db-password>;"))
     Private _path As String
     Private _convertDesignID As Integer
     Private _convertDesignName As String
@@ -112,8 +112,8 @@ Public Class Convert2
         _path = Path.GetDirectoryName(filePath) & "\"
         _convertCustomerID = customerID
 
-        CleanUpData()
         _convertDesignID = GetNewDesignID()
+        CleanUpData()
         ProcessDefinitionFile()
         ImportColors()
         ConvertFieldFile()
@@ -238,8 +238,8 @@ Public Class Convert2
 
     ''' <summary>
     ''' Removes the elements, schema and dictionary rows of any earlier import with the same
-    ''' customer and design name, so a re-import does not duplicate them. The subquery yields no ID
-    ''' when the design is new, and then nothing is deleted.
+    ''' customer and design name, so a re-import does not duplicate them. A design that
+    ''' GetNewDesignID has just set up has no such rows, and then nothing is deleted.
     ''' </summary>
     Private Sub CleanUpData()
         _cn.Open()

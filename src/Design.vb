@@ -93,6 +93,10 @@ Public Class Design
         ' under _localDataPath. The service is only consulted when no cached file exists.
         If Not System.IO.File.Exists(_localDataPath & _designID & ".color.xml") Then
 
+            ' The folder is gone after Tools > Reset to Factory Settings.
+            If Not System.IO.Directory.Exists(_localDataPath) Then
+                System.IO.Directory.CreateDirectory(_localDataPath)
+            End If
 
             Dim data As DataTable = _service.GetDesign(_designID)
             ' This assumes GetDesign returns at least one row. A non-empty Color value is taken as
@@ -116,9 +120,6 @@ Public Class Design
                     WriteSetting("PaletteName" & _designID, "Palette: Default TAB")
                 End If
 
-                If Not System.IO.Directory.Exists(_localDataPath) Then
-                    System.IO.Directory.CreateDirectory(_localDataPath)
-                End If
                 ' The schema is written with the data because DataTable.ReadXml needs it to
                 ' rebuild the table on the next load.
                 _colorMap.WriteXml(_localDataPath & _designID & ".color.xml", System.Data.XmlWriteMode.WriteSchema)

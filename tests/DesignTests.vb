@@ -25,7 +25,7 @@ Module DesignTests
         Equal(160, grid.Columns("Last Name").Width, "width from MaxLength")
         Equal("6321-00-CLCOM", Common._stock("ModelNo"), "stock of a single design")
         Equal("Palette: Default TAB", Common.ReadSetting("PaletteName1", ""), "palette")
-        Check(design.lblTotals.Text.StartsWith("Total Rows: 0  |  Selected for Print: 0  |  Available Label Prints Left: 500"), design.lblTotals.Text)
+        Check(design.lblTotals.Text.StartsWith("Total Rows: 0  |  Selected for Print: 0  |  Available Label Prints Left: 0"), design.lblTotals.Text)
         crumbs.butCrumb1.PerformClick()
         Open(crumbs, 2)
         Equal("6380-00-CLCOM", Common._stock("ModelNo"), "stock of a multiple-label design")

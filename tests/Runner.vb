@@ -1,8 +1,9 @@
+Imports System.Configuration
 Imports System.Reflection
 
 ''' <summary>
-''' Starts the label service stand-in on free ports with a copy of its data, runs every public
-''' method of the *Tests modules in order and ends with "N passed, N failed".
+''' Starts the label service stand-in at the addresses of App.config with a copy of its data, runs
+''' every public method of the *Tests modules in order and ends with "N passed, N failed".
 ''' </summary>
 Module Runner
     Friend Root As String
@@ -14,9 +15,8 @@ Module Runner
         Root = args(0)
         DataFile = Path.Combine(Path.GetTempPath, "LabelData.xml")
         File.Copy(Path.Combine(Root, "stubs", "LabelService", "LabelData.xml"), DataFile, True)
-        _service = Process.Start(New ProcessStartInfo("mono", String.Format("""{0}"" --port {1} --sql-port {2} --data ""{3}""", _
-            Path.Combine(Root, "stubs", "bin", "LabelService.exe"), FreePort(), FreePort(), DataFile)) With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        Console.WriteLine(_service.StandardOutput.ReadLine())
+        GiveCredits(1002, 52)
+        StartService()
         Application.EnableVisualStyles()
         Dim passed, failed As Integer
         Try
@@ -41,18 +41,30 @@ Module Runner
                 Next
             Next
         Finally
-            _service.Kill()
+            StopService()
         End Try
         Console.WriteLine(passed & " passed, " & failed & " failed")
         Return If(failed = 0, 0, 1)
     End Function
 
-    Private Function FreePort() As Integer
-        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        listener.Start()
-        FreePort = CType(listener.LocalEndpoint, Net.IPEndPoint).Port
-        listener.Stop()
-    End Function
+    ''' <summary>The seed gives no print credits (they come with label orders): the tests' copy gets some.</summary>
+    Private Sub GiveCredits(ByVal customerID As Integer, ByVal credits As Integer)
+        Dim data As XDocument = XDocument.Load(DataFile)
+        data.Root.Elements("Customer").Single(Function(c) c.@CustomerID = customerID).SetAttributeValue("Credits", credits)
+        data.Save(DataFile)
+    End Sub
+
+    Friend Sub StartService()
+        Dim sql As New SqlClient.SqlConnectionStringBuilder(ConfigurationManager.AppSettings("ConnectionString"))
+        _service = Process.Start(New ProcessStartInfo("mono", String.Format("""{0}"" --port {1} --sql-port {2} --data ""{3}""", _
+            Path.Combine(Root, "stubs", "bin", "LabelService.exe"), New Uri(ConfigurationManager.AppSettings("ServiceAddress")).Port, sql.DataSource.Split(","c)(1), DataFile)) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Console.WriteLine(_service.StandardOutput.ReadLine())
+    End Sub
+
+    Friend Sub StopService()
+        _service.Kill()
+        _service.WaitForExit()
+    End Sub
 
     Friend Sub Check(ByVal condition As Boolean, ByVal message As String)
         If Not condition Then Throw New Exception(message)

@@ -23,14 +23,24 @@ Module StartTests
         Equal("0,1", String.Join(",", logged), "sign-in and sign-out of the session")
     End Sub
 
-    Public Sub WithoutServiceShowsFirewallPicture()
-        Dim address As String = Common.ReadSetting("ServiceAddress", "")
-        Common.WriteSetting("ServiceAddress", "http://127.0.0.1:9/Service1.svc")
+    Public Sub WithoutServiceTheHostShowsTheFirewallPicture()
+        StopService()
         Try
-            Dim crumbs As New Crumbs
-            Check(crumbs.Controls.OfType(Of PictureBox).Any(Function(p) p.Image IsNot Nothing), "firewall picture shown")
+            Dim shown As Boolean
+            Dim look As New Timer With {.Interval = 3000}
+            AddHandler look.Tick, Sub()
+                                      look.Stop()
+                                      Dim page As Form = Application.OpenForms.Cast(Of Form).Single(Function(f) f.Text = "MelteLio")
+                                      Dim picture As PictureBox = TryCast(page.Controls.OfType(Of Crumbs).Single.Controls(0), PictureBox)
+                                      shown = picture IsNot Nothing AndAlso picture.Visible AndAlso picture.Image IsNot Nothing
+                                      page.Close()
+                                  End Sub
+            look.Start()
+            ' The example host's own start; it returns when its page closes.
+            Reflection.Assembly.Load("Host").EntryPoint.Invoke(Nothing, New Object() {New String() {"1", "2", "1001"}})
+            Check(shown, "firewall picture on the open page")
         Finally
-            Common.WriteSetting("ServiceAddress", address)
+            StartService()
             Common._service = Common.GetMelteLioService()
         End Try
     End Sub

@@ -1,7 +1,8 @@
 ''' <summary>Job 8: the Tools menu's refresh, reveal and reset; job 11: connecting to and importing data files.</summary>
 Module ToolsTests
-    Public Sub RefreshRedrawsThumbnailsRevealListsTheFolderResetClearsEverything()
-        Dim splash As LabelSplash = SplashOf(SignIn(3, 1001))
+    Public Sub RefreshRedrawsThumbnailsRevealShowsTheFolderResetClearsEverything()
+        Dim crumbs As Crumbs = SignIn(3, 1001)
+        Dim splash As LabelSplash = SplashOf(crumbs)
         Dim thumbnail As String = Common._localDataPath & "1.splash.bmp"
         File.SetLastWriteTime(thumbnail, Now.AddDays(-1))
         splash.RefreshLabelCacheToolStripMenuItem.PerformClick()
@@ -10,14 +11,13 @@ Module ToolsTests
         Environment.CurrentDirectory = Path.Combine(Root, "stubs", "bin")
         Answer("Yes")
         splash.RevealStoragePathToolStripMenuItem.PerformClick()
-        Dim address As String = Common.ReadSetting("ServiceAddress", "")
-        Dim connection As String = Common.ReadSetting("ConnectionString", "")
+        Equal(Common._localDataPath & vbNewLine & vbNewLine & "Open storage path?", Seen.Last, "storage path")
         Answer("Yes", "OK")
         splash.ResetToFactorySettingsToolStripMenuItem.PerformClick()
         Check(Not Directory.Exists(Common._localDataPath), "data folder deleted")
-        Equal("none", Common.ReadSetting("ServiceAddress", "none"), "settings deleted")
-        Common.WriteSetting("ServiceAddress", address)
-        Common.WriteSetting("ConnectionString", connection)
+        Equal("none", Common.ReadSetting("Stock1", "none"), "settings deleted")
+        DesignTests.Open(crumbs, 1)
+        Equal("Design Name: Patient Chart", crumbs.lblInfoOne.Text, "a design opens from the service after the reset")
     End Sub
 
     Public Sub DataFilesAreConnectedReadOnlyOrImportedForEditing()

@@ -7,6 +7,8 @@ Module Host
     <STAThread()> _
     Sub Main(ByVal args() As String)
         Application.EnableVisualStyles()
+        ' As on the page, an error in the control's own events leaves it shown as it is.
+        AddHandler Application.ThreadException, Sub(sender, e) Console.Error.WriteLine(e.Exception.Message)
         Dim crumbs As New MelteLio.ActiveX.Crumbs
         Try
             Dim contactID As Integer = args(1)

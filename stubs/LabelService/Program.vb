@@ -3,13 +3,11 @@
 Imports System.IO
 Imports System.ServiceModel
 Imports System.Threading
-Imports Microsoft.Win32
 
 Module Program
     ''' <summary>
     ''' LabelService [--port 8731] [--sql-port 1433] [--data LabelData.xml]: serves the label service
-    ''' at http://127.0.0.1:port/Service1.svc and SQL on 127.0.0.1:sql-port, and points the
-    ''' control's settings at both.
+    ''' at http://127.0.0.1:port/Service1.svc and SQL on 127.0.0.1:sql-port.
     ''' </summary>
     Sub Main(ByVal args() As String)
         Dim port As Integer = Argument(args, "--port", "8731")
@@ -25,13 +23,6 @@ Module Program
         host.Open()
         Dim sql As New TdsServer(sqlPort)
         sql.Start()
-
-        ' The settings that Common.GetMelteLioService and Convert2 read.
-        Using settings As RegistryKey = Registry.CurrentUser.CreateSubKey("SOFTWARE\TAB Products\MELTELIONextGen")
-            settings.SetValue("ServiceAddress", address)
-            settings.SetValue("ConnectionString", "Data Source=127.0.0.1," & sqlPort & ";Initial Catalog=MelteLio;User ID=labelservice;Password=labelservice;")
-            settings.Flush()
-        End Using
         Console.WriteLine("Label service stand-in ready at " & address & ", SQL on 127.0.0.1," & sqlPort)
         Thread.Sleep(Timeout.Infinite)
     End Sub

@@ -26,6 +26,7 @@ Partial Public Class ChangePassword
             ' user can try again.
             If Common._service.ChangePassword(Common._contactInfo.Item("email").ToString, txtOldPassword.Text, txtNewPassword.Text, txtRepeatPassword.Text) = 0 Then
                 MsgBox("Password changed successfully.", MsgBoxStyle.Information, "Changing Password")
+                Me.DialogResult = Windows.Forms.DialogResult.OK
                 Me.Dispose()
             Else
                 MsgBox("Password change failed.", MsgBoxStyle.Critical, "Changing Password")

@@ -24,7 +24,6 @@ Partial Class Customers
     Private Sub InitializeComponent()
         Me.DataGridView1 = New System.Windows.Forms.DataGridView
         Me.OK_Button = New System.Windows.Forms.Button
-        Me.Cancel_Button = New System.Windows.Forms.Button
         CType(Me.DataGridView1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
@@ -43,29 +42,19 @@ Partial Class Customers
         '
         'OK_Button
         '
-        Me.OK_Button.Location = New System.Drawing.Point(316, 324)
+        Me.OK_Button.Location = New System.Drawing.Point(397, 324)
         Me.OK_Button.Name = "OK_Button"
         Me.OK_Button.Size = New System.Drawing.Size(75, 27)
         Me.OK_Button.TabIndex = 1
         Me.OK_Button.Text = "OK"
         '
-        'Cancel_Button
-        '
-        Me.Cancel_Button.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        Me.Cancel_Button.Location = New System.Drawing.Point(397, 324)
-        Me.Cancel_Button.Name = "Cancel_Button"
-        Me.Cancel_Button.Size = New System.Drawing.Size(75, 27)
-        Me.Cancel_Button.TabIndex = 2
-        Me.Cancel_Button.Text = "Cancel"
-        '
         'Customers
         '
         Me.AcceptButton = Me.OK_Button
-        Me.CancelButton = Me.Cancel_Button
         Me.ClientSize = New System.Drawing.Size(484, 361)
+        Me.ControlBox = False
         Me.Controls.Add(Me.DataGridView1)
         Me.Controls.Add(Me.OK_Button)
-        Me.Controls.Add(Me.Cancel_Button)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
         Me.MinimizeBox = False
@@ -79,6 +68,5 @@ Partial Class Customers
     End Sub
     Friend WithEvents DataGridView1 As System.Windows.Forms.DataGridView
     Friend WithEvents OK_Button As System.Windows.Forms.Button
-    Friend WithEvents Cancel_Button As System.Windows.Forms.Button
 
 End Class

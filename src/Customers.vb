@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Staff pick the customer account to work with: the rows of j (CustomerID, AccountNo,
-''' CompanyName) are listed and OK keeps the chosen CustomerID.
+''' CompanyName) are listed and OK keeps the chosen CustomerID; the dialog closes no other way.
 ''' </summary>
 Public Class Customers
     Public j As DataTable
@@ -10,15 +10,10 @@ Public Class Customers
         DataGridView1.DataSource = j
     End Sub
 
-    Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click, DataGridView1.CellDoubleClick
+    Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         If DataGridView1.CurrentRow Is Nothing Then Exit Sub
         SelectedCustomerID = DataGridView1.CurrentRow.Cells("CustomerID").Value
         Me.DialogResult = Windows.Forms.DialogResult.OK
-        Me.Close()
-    End Sub
-
-    Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
-        Me.DialogResult = Windows.Forms.DialogResult.Cancel
         Me.Close()
     End Sub
 End Class

@@ -26,6 +26,9 @@ Public Class Design
     End Property
     Private Sub Design_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         _service = GetMelteLioService()
+        ' A lookup cell's list asks for the BindingContext as its edit begins; when the page makes
+        ' it then, Mono rebinds the grid and so ends that edit. It is made here instead.
+        DataGridView1.BindingContext = Me.BindingContext
 
         ' _customerID, _contactID and _country come from DesginMode. If it has not been called
         ' before Load, the grid and totals keep their designer sizes.
@@ -181,12 +184,12 @@ Public Class Design
 
         LoadStock()
         LabelWorkSpace1.LoadDesign(designID)
+        ' LoadData reads this design's data source.
+        _storeType = ReadSetting("StoreType" & _designID.ToString, "Local")
+        _storePath = ReadSetting("StorePath" & _designID.ToString, "")
         LoadData(sampleData)
 
         LabelWorkSpace1.CreateLabel()
-
-        _storeType = ReadSetting("StoreType" & _designID.ToString, "Local")
-        _storePath = ReadSetting("StorePath" & _designID.ToString, "")
 
         WriteSetting("LastOpenDesignID", _designID)
         WriteSetting("LastOpenDesignName", _designName)
@@ -419,6 +422,8 @@ Public Class Design
                 lblDataStatus.Text = "Enter Label Data"
             End If
 
+            ' The preview lets go of the old rows before they leave the grid.
+            LabelWorkSpace1.LabelData(-1, Nothing)
             DataGridView1.Rows.Clear()
 
             Dim fieldData As List(Of String())
@@ -604,6 +609,8 @@ Public Class Design
             mulitPanel = New LabelWorkSpace
             mulitPanel.Name = "multi"
             mulitPanel.LoadDesign(_service.GetMulSiblingDesignID(_designID))
+            ' LoadDesign makes the sibling the open design; the design opened stays so.
+            Common._designID = _designID
         End If
         For Each row As DataGridViewRow In DataGridView1.Rows
             If Not row.IsNewRow And CType(row.Tag, Boolean) Then
@@ -901,6 +908,11 @@ Public Class Design
         End Select
         DrawTotals()
     End Sub
+    Private Sub DataGridView1_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DataGridView1.MouseClick
+        ' For a click on a row header Mono raises only MouseClick, .NET only RowHeaderMouseClick.
+        Dim hit As DataGridView.HitTestInfo = DataGridView1.HitTest(e.X, e.Y)
+        If hit.Type = DataGridViewHitTestType.RowHeader Then DataGridView1_RowHeaderMouseClick(sender, New DataGridViewCellMouseEventArgs(-1, hit.RowIndex, e.X, e.Y, e))
+    End Sub
     Private Sub DataGridView1_RowPostPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowPostPaintEventArgs) Handles DataGridView1.RowPostPaint
 
 
@@ -928,6 +940,8 @@ Public Class Design
         ' several times.
         RemoveHandler DataGridView1.EditingControl.KeyPress, AddressOf HandleKeyStrokes
         AddHandler DataGridView1.EditingControl.KeyPress, AddressOf HandleKeyStrokes
+        ' Mono does not hand the column's MaxInputLength to the editing TextBox.
+        If TypeOf e.Control Is TextBox Then CType(e.Control, TextBox).MaxLength = CType(DataGridView1.CurrentCell.OwningColumn, DataGridViewTextBoxColumn).MaxInputLength
 
     End Sub
     Private Sub HandleKeyStrokes(ByVal sender As Object, ByVal e As KeyPressEventArgs)

@@ -561,8 +561,9 @@ Public Class LabelPrint
 
   Private Sub _document_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles _document.PrintPage
     ' The user offset is added unscaled, and the stock margin is scaled by 0.4. DrawLabelOutlines
-    ' places outlines the same way, so keep the two in step.
-    e.Graphics.DrawImage(_activeSheet, Convert.ToInt32(nupLeft.Value) + CInt(CInt(_stock("LeftMargin")) * 0.2 * 2), CSng(nupTop.Value + CInt(CInt(_stock("TopMargin")) * 0.2 * 2)))
+    ' places outlines the same way, so keep the two in step. The sheet is sized from its
+    ' resolution in hundredths of an inch, as Mono's printer Graphics does not read it.
+    e.Graphics.DrawImage(_activeSheet, Convert.ToInt32(nupLeft.Value) + CInt(CInt(_stock("LeftMargin")) * 0.2 * 2), CSng(nupTop.Value + CInt(CInt(_stock("TopMargin")) * 0.2 * 2)), _activeSheet.Width * 100 / _activeSheet.HorizontalResolution, _activeSheet.Height * 100 / _activeSheet.VerticalResolution)
 
     DrawLabelOutlines(e.Graphics, "print")
 

@@ -407,8 +407,7 @@ Public Class LabelSplash
         ofd.Filter = "MELTELIO Definition File (*.Def)|*.def|MELTELIO Multiple File (*.Mul)|*.mul"
         ofd.InitialDirectory = "C:\MELTELIO"
         ofd.FileName = "*.DEF;*.MUL"
-        ofd.ShowDialog(Me)
-        If ofd.FileName.Length > 0 Then
+        If ofd.ShowDialog(Me) = DialogResult.OK Then
             ' Only SecurityLevel 3 and above may import. The file is chosen before this check.
             If _contactInfo("SecurityLevel") < 3 Then
                 Windows.Forms.MessageBox.Show("Designs can only be imported by designers and technical support representatives.", "Convert MELTELIO 7 Designs", MessageBoxButtons.OK, MessageBoxIcon.Information)

@@ -15,6 +15,8 @@ Public Class Ruler
 
     Public Sub New()
         Me.DoubleBuffered = True
+        ' The arrow keys stay with the preview, which nudges the picked element.
+        Me.SetStyle(ControlStyles.Selectable, False)
     End Sub
 
     Public Property Orientation() As OrientationEnum

@@ -29,14 +29,16 @@ Module CatalogTests
     End Sub
 
     Public Sub DescriptionIsSavedForUsersButNotForTheDemoAccount()
-        For Each contact As Integer In New Integer() {1, 2}
-            Dim crumbs As Crumbs = SignIn(contact, 1001)
-            Dim box As TextBox = SplashOf(crumbs).panLabels.Controls.Find("txt1", False)(0)
-            box.Text = "Edited by contact " & contact
-            Raise(box, "OnLostFocus", EventArgs.Empty)
-            SignOut(crumbs)
-        Next
-        Equal("Edited by contact 2", Common._service.GetDesignList(1001).Select("DesignID=1")(0)("Description"), "description")
+        Dim Edit = Function(contact As Integer) As String
+                       Dim crumbs As Crumbs = SignIn(contact, 1001)
+                       Dim box As TextBox = SplashOf(crumbs).panLabels.Controls.Find("txt1", False)(0)
+                       box.Text = "Edited by contact " & contact
+                       Raise(box, "OnLostFocus", EventArgs.Empty)
+                       SignOut(crumbs)
+                       Return Common._service.GetDesignList(1001).Select("DesignID=1")(0)("Description")
+                   End Function
+        Equal("Colour-coded patient chart end tab", Edit(1), "the demo account's description")
+        Equal("Edited by contact 2", Edit(2), "a user's description")
     End Sub
 
     Public Sub DeleteKeyDeletesOnlyFromSecurityLevelTwo()

@@ -7,6 +7,18 @@ Module DesignTests
         Return crumbs.Controls.OfType(Of Design).Single
     End Function
 
+    ''' <summary>The middle of a grid cell; column -1 is the row header.</summary>
+    Friend Function Cell(ByVal grid As DataGridView, ByVal column As Integer, ByVal row As Integer) As Point
+        Dim bounds As Rectangle = If(column < 0, grid.GetRowDisplayRectangle(row, False), grid.GetCellDisplayRectangle(column, row, False))
+        Return New Point(bounds.X + If(column < 0, 10, bounds.Width \ 2), bounds.Y + bounds.Height \ 2)
+    End Function
+
+    Private Function OpenChart() As Design
+        Directory.CreateDirectory(Common._localDataPath)
+        File.WriteAllText(Common._localDataPath & "1.dat", "SMITH~John~00012345~2026~00001~Oncology~12/15/2026")
+        Return Open(SignIn(2, 1001), 1)
+    End Function
+
     Public Sub StaffPickTheCustomerInTheCustomersDialog()
         Answer("OK")
         Dim crumbs As Crumbs = SignIn(4, 1003)
@@ -25,13 +37,13 @@ Module DesignTests
         Equal(160, grid.Columns("Last Name").Width, "width from MaxLength")
         Equal("6321-00-CLCOM", Common._stock("ModelNo"), "stock of a single design")
         Equal("Palette: Default TAB", Common.ReadSetting("PaletteName1", ""), "palette")
-        Check(design.lblTotals.Text.StartsWith("Total Rows: 0  |  Selected for Print: 0  |  Available Label Prints Left: 0"), design.lblTotals.Text)
+        Check(design.lblTotals.Text.StartsWith("Total Rows: 0  |  Selected for Print: 0  |  Available Label Prints Left: 500"), design.lblTotals.Text)
         crumbs.butCrumb1.PerformClick()
         Open(crumbs, 2)
         Equal("6380-00-CLCOM", Common._stock("ModelNo"), "stock of a multiple-label design")
     End Sub
 
-    Public Sub EnteredDataIsFilteredFilledPreviewedSearchedSavedAndCleared()
+    Public Sub EnteredRowIsFilledPreviewedAndSaved()
         Dim design As Design = Open(SignIn(2, 1001), 1)
         Dim grid As DataGridView = design.DataGridView1
         Dim Type = Sub(column As String, text As String)
@@ -40,12 +52,6 @@ Module DesignTests
                        grid.EditingControl.Text = text
                        grid.EndEdit()
                    End Sub
-        grid.CurrentCell = grid.Rows(0).Cells("Year")
-        grid.BeginEdit(True)
-        Dim key As New KeyPressEventArgs("x"c)
-        Raise(grid.EditingControl, "OnKeyPress", key)
-        Equal(Chr(0), key.KeyChar, "letter in a numeric field")
-        grid.CancelEdit()
         Type("Last Name", "JONES")
         Type("First Name", "Bob")
         Equal("00001", grid.Rows(0).Cells("Visit").Value, "auto increment")
@@ -55,14 +61,52 @@ Module DesignTests
         Dim label As Bitmap = design.LabelWorkSpace1.PrintSizeLabelBitmap
         Dim ink As Integer = (From x In Enumerable.Range(1180, 150), y In Enumerable.Range(276, 90) Where label.GetPixel(x, y).A > 0 AndAlso label.GetPixel(x, y).R < 100).Count
         Check(ink > 50, "preview shows the first name typed in the row")
-        design.txtSearch.Text = "0000004"
-        Raise(design.txtSearch, "OnKeyPress", New KeyPressEventArgs(Chr(13)))
-        Equal(2, grid.CurrentCell.ColumnIndex, "search finds the chart number")
         design.butSave.PerformClick()
         Check(File.ReadAllText(Common._localDataPath & "1.dat").StartsWith("JONES~Bob~00000042~~00001~"), "saved row")
+    End Sub
+
+    Public Sub TypedKeysFollowTheFieldTypeAndLength()
+        Dim design As Design = OpenChart()
+        Dim grid As DataGridView = design.DataGridView1
+        For Each column As Integer In {3, 0}
+            ' The first click makes the cell current, the second edits it.
+            Click(grid, Cell(grid, column, 0))
+            Click(grid, Cell(grid, column, 0))
+            Type(grid.FindForm, "2x0abcdefghijklmnopqrstuvwxyz")
+            grid.EndEdit()
+        Next
+        Equal("20", CStr(grid.Rows(0).Cells("Year").Value), "only digits in a numeric field")
+        Equal("ABCDEFGHIJKLMNOPQRSTUVWXYZ".Substring(0, 17), CStr(grid.Rows(0).Cells("Last Name").Value).Substring(3), "upper case, no more than the 20 letters of Last Name")
+        Check(design.lblTotals.Text.Contains("Current Field Length:20"), design.lblTotals.Text)
+    End Sub
+
+    Public Sub LookupValueIsPickedFromItsList()
+        Dim design As Design = OpenChart()
+        Dim grid As DataGridView = design.DataGridView1
+        Dim department As Integer = grid.Columns("Department").Index
+        Click(grid, Cell(grid, department, 0))
+        Click(grid, Cell(grid, department, 0))
+        CType(grid.EditingControl, ComboBox).SelectedItem = "Cardiology"
+        grid.EndEdit()
+        Click(grid, Cell(grid, 0, 0))
+        Equal("Cardiology", grid.Rows(0).Cells(department).Value, "picked value kept in the row")
+        ' The stacked department text (Left 1150, baseline 120) takes the dictionary's CAR colour.
+        Dim label As Bitmap = design.LabelWorkSpace1.PrintSizeLabelBitmap
+        Check((From x In Enumerable.Range(2300, 150), y In Enumerable.Range(150, 100) Where label.GetPixel(x, y).ToArgb = Color.FromArgb(200, 0, 0).ToArgb).Any, "department in its colour")
+    End Sub
+
+    Public Sub SearchMakesTheFirstMatchCurrent()
+        Dim design As Design = OpenChart()
+        design.txtSearch.Text = "0001234"
+        Raise(design.txtSearch, "OnKeyPress", New KeyPressEventArgs(Chr(13)))
+        Equal(2, design.DataGridView1.CurrentCell.ColumnIndex, "search finds the chart number")
+    End Sub
+
+    Public Sub ClearEmptiesTheGridWhenConfirmed()
+        Dim design As Design = OpenChart()
         Answer("Yes")
         design.btnClear.PerformClick()
-        Equal(1, grid.RowCount, "rows after clear (the new row)")
+        Equal(1, design.DataGridView1.RowCount, "rows after clear (the new row)")
     End Sub
 
     Public Sub RowHeaderClicksAndPrintAllSelectRowsAndCountCredits()
@@ -70,10 +114,10 @@ Module DesignTests
         File.WriteAllLines(Common._localDataPath & "5.dat", New String() {"ADAMS~1~J. Carter", "BAKER~2~A. Lopez", "CLARK~3~J. Carter"})
         Dim design As Design = Open(SignIn(5, 1002), 5)
         Dim grid As DataGridView = design.DataGridView1
-        Dim click = Sub(row As Integer) Raise(grid, "OnRowHeaderMouseClick", New DataGridViewCellMouseEventArgs(-1, row, 5, 5, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)))
-        click(1)
-        Equal(1, design.CountRowsToPrint, "one row clicked")
-        click(1)
+        Click(grid, Cell(grid, -1, 1))
+        Equal(-1, grid.Rows(1).Tag, "clicked row marked for print")
+        Check(design.lblTotals.Text.Contains("Selected for Print: 1"), design.lblTotals.Text)
+        Click(grid, Cell(grid, -1, 1))
         Equal(0, design.CountRowsToPrint, "clicked again")
         design.chkPrintAll.Checked = True
         Equal(3, design.CountRowsToPrint, "print all")

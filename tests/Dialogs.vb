@@ -9,6 +9,7 @@ Module Dialogs
     Friend Seen As New List(Of String)
     Friend Unexpected As String
     Private ReadOnly _answers As New Queue(Of String)
+    Private _file As String
     Private _waited As Integer
     Private WithEvents _timer As New Windows.Forms.Timer With {.Interval = 100}
 
@@ -18,7 +19,14 @@ Module Dialogs
         Next
     End Sub
 
+    ''' <summary>Types the file's name into the next file dialog and clicks Open.</summary>
+    Friend Sub AnswerFile(ByVal file As String)
+        _file = file
+        Answer("Open")
+    End Sub
+
     Friend Sub Clear()
+        _file = Nothing
         _answers.Clear()
         Seen.Clear()
         Unexpected = Nothing
@@ -44,20 +52,22 @@ Module Dialogs
             Exit Sub
         End If
         For Each form As Form In forms
-            Dim button As Button = Buttons(form).FirstOrDefault(Function(b) b.Text.Replace("&", "") = _answers.Peek)
+            Dim button As Button = Controls(Of Button)(form).FirstOrDefault(Function(b) b.Text.Replace("&", "") = _answers.Peek)
             If button IsNot Nothing Then
                 Seen.Add(Message(form))
-                _answers.Dequeue()
-                _timer.Stop()
-                button.PerformClick()
-                _timer.Start()
+                If _answers.Dequeue() = "Open" AndAlso _file IsNot Nothing Then
+                    Controls(Of ComboBox)(form).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = _file
+                    _file = Nothing
+                End If
+                ' Posted, so that windows the click opens are answered too.
+                button.BeginInvoke(New MethodInvoker(AddressOf button.PerformClick))
                 Exit Sub
             End If
         Next
     End Sub
 
-    Private Function Buttons(ByVal parent As Control) As IEnumerable(Of Button)
-        Return parent.Controls.OfType(Of Button).Concat(parent.Controls.Cast(Of Control).SelectMany(Function(c) Buttons(c)))
+    Private Function Controls(Of T As Control)(ByVal parent As Control) As IEnumerable(Of T)
+        Return parent.Controls.OfType(Of T).Concat(parent.Controls.Cast(Of Control).SelectMany(Function(c) Controls(Of T)(c)))
     End Function
 
     ''' <summary>Lets the control's own messages run, for the given time.</summary>

@@ -1,14 +1,26 @@
-''' <summary>Job 7: TQ7 designs converted into the database through the SQL stand-in.</summary>
+''' <summary>Job 7: Tools > Import TQ 7 Designs converts TQ7 designs into the database through the SQL stand-in.</summary>
 Module ImportTests
-    Public Sub ImportAndReconvertAndMultipleLabelSet()
-        Answer("OK")
-        SignIn(4, 1003)
-        Dim folder As String = Path.Combine(Root, "tests", "data")
+    ''' <summary>Signs in for customer 1001 (staff by default) and imports a sample file through the Tools menu.</summary>
+    Private Function Import(ByVal file As String, Optional ByVal contact As Integer = 4, Optional ByVal thenAnswer As String = Nothing) As LabelSplash
+        If contact = 4 Then Answer("OK")
+        Dim splash As LabelSplash = SplashOf(SignIn(contact, 1001))
         ' A bitmap file named in the .def is looked up from the current folder.
-        Environment.CurrentDirectory = folder
-        Dim chartID As Integer = New Convert2().Convert(1001, Path.Combine(folder, "Chart.def"))
+        Environment.CurrentDirectory = Path.Combine(Root, "tests", "data")
+        If file Is Nothing Then Answer("Cancel") Else AnswerFile(Path.Combine(Root, "tests", "data", file))
+        If thenAnswer IsNot Nothing Then Answer(thenAnswer)
+        splash.ImportTQ7DesignsToolStripMenuItem.PerformClick()
+        Return splash
+    End Function
+
+    Private Function DesignID(ByVal name As String) As Integer
+        Return Common._service.GetDesignList(1001).Select("DesignName='" & name & "'")(0)("DesignID")
+    End Function
+
+    Public Sub ImportedDesignJoinsTheCatalog()
+        Dim splash As LabelSplash = Import("Chart.def")
+        Dim chartID As Integer = DesignID("Chart")
+        Check(splash.panLabels.Controls.Find(chartID, False).Any, "in the catalog")
         Dim service = Common._service
-        Equal("Chart", service.GetDesign(chartID).Rows(0)("DesignName"), "design added")
         Dim elements As DataTable = service.GetDesignElements(chartID)
         Equal("label,box,text,text,barcode,bitmap,line", String.Join(",", elements.Rows.Cast(Of DataRow).Select(Function(r) r("ElementType"))), "elements")
         Dim box As DataRow = elements.Rows(1)
@@ -24,13 +36,32 @@ Module ImportTests
         Dim palette As New DataTable
         palette.ReadXml(Common._localDataPath & chartID & ".color.xml")
         Equal("255,215,0,1", String.Join(",", {palette.Rows(2)("BackColorR"), palette.Rows(2)("BackColorG"), palette.Rows(2)("BackColorB"), palette.Rows(2)("Stripes")}), "imported colour")
+    End Sub
 
-        Equal(chartID, New Convert2().Convert(1001, Path.Combine(folder, "Chart.def")), "reconverted into the same design")
-        Equal(7, service.GetDesignElements(chartID).Rows.Count, "elements replaced, not doubled")
+    Public Sub ReconvertReplacesTheElementsAndTheThumbnail()
+        Import("Chart.def")
+        Dim chartID As Integer = DesignID("Chart")
+        Dim thumbnail As String = Common._localDataPath & chartID & ".splash.bmp"
+        Call New Bitmap(10, 10).Save(thumbnail)
+        Import("Chart.def")
+        Equal(chartID, DesignID("Chart"), "the same design")
+        Equal(7, Common._service.GetDesignElements(chartID).Rows.Count, "elements replaced, not doubled")
+        Check(New Bitmap(thumbnail).Width > 10, "the thumbnail is drawn again")
+    End Sub
 
-        Call New Convert2().ConvertMul(1001, Path.Combine(folder, "Folder.mul"))
-        Dim tabID As Integer = service.GetDesignList(1001).Select("DesignName='ChartTab'")(0)("DesignID")
-        Check(service.GetMulID(chartID) > 0 AndAlso service.GetMulID(chartID) = service.GetMulID(tabID), "one Mul set")
-        Equal(tabID, service.GetMulSiblingDesignID(chartID), "sibling")
+    Public Sub MulFileMakesOneMultipleLabelSet()
+        Import("Folder.mul")
+        Dim chartID As Integer = DesignID("Chart")
+        Dim tabID As Integer = DesignID("ChartTab")
+        Check(Common._service.GetMulID(chartID) > 0 AndAlso Common._service.GetMulID(chartID) = Common._service.GetMulID(tabID), "one Mul set")
+        Equal(tabID, Common._service.GetMulSiblingDesignID(chartID), "sibling")
+    End Sub
+
+    Public Sub CancelOrAContactBelowStaffImportsNothing()
+        Import(Nothing)
+        Dim designs As Integer = Common._service.GetDesignList(1001).Rows.Count
+        Import("ChartTab.def", 3, "OK")
+        Equal("Designs can only be imported by designers and technical support representatives.", Seen.Last, "a manager's answer")
+        Equal(designs, Common._service.GetDesignList(1001).Rows.Count, "designs")
     End Sub
 End Module

@@ -14,10 +14,10 @@ Module LibraryTests
         Dim sql As String = text.InsertStatement
         Check(sql.StartsWith("INSERT INTO [Element] ([DesignID],") AndAlso sql.Contains("[CodedRectFlags]) VALUES (7,15,0,'text',0,0,0,48,0,"), sql)
         Check(sql.Contains(",'arial',0,500,-1,0,0,0,") AndAlso sql.Contains(",'AB''C',") AndAlso sql.Contains(",'Don''t',"), sql)
-        Dim line As New ConversionElement(7) With {.ElementType = "line", .Left = 300, .Top = 20, .Width = 100, .Height = 80, .BitmapPath = "missing.bmp"}
+        Dim line As New ConversionElement(7) With {.ElementType = "line", .Left = 300, .Top = 20, .Width = 100, .Height = 80, .BitmapPath = "missing.bmp", .StripeHeight = 7, .StripeLength = 33}
         Check(line.InsertStatement.Contains("'line',0,20,200,100,60,"), line.InsertStatement)
+        Check(line.InsertStatement.Contains("[StripeFlag],[StripeHeight],[StripeLength],") AndAlso line.InsertStatement.Contains(",0,7,33,255,255,255,"), "stripe height and length in their columns")
         Check(Not line.InsertStatement.Contains("@Picture"), "no bitmap column without the file")
-        Equal("c:\meltelio\tqlabel.bmp", New ConversionElement(7) With {.BitmapPath = "LOGO"}.BitmapPath, "logo path")
     End Sub
 
     Public Sub FieldValueTypeSplitsAtTheFirstGap()

@@ -2,20 +2,30 @@ Imports System.Drawing.Printing
 
 ''' <summary>Job 15: the print step lays the selected rows out on sheets of the stock.</summary>
 Module PrintTests
-    Public Sub SelectedRowsPrintOnSheetsOfLabelsPerPage()
+    Private Function PrintStep(ByVal contact As Integer, ByVal customer As Integer, ByVal designID As Integer, ByVal rows As Integer) As Crumbs
         Directory.CreateDirectory(Common._localDataPath)
-        File.WriteAllLines(Common._localDataPath & "5.dat", Enumerable.Range(1, 9).Select(Function(i) "CLIENT" & i & "~" & i & "~J. Carter").ToArray)
-        Dim crumbs As Crumbs = SignIn(5, 1002)
-        Dim design As Design = DesignTests.Open(crumbs, 5)
-        design.chkPrintAll.Checked = True
+        File.WriteAllLines(Common._localDataPath & designID & ".dat", Enumerable.Range(1, rows).Select(Function(i) "CLIENT" & i & "~" & i & "~J. Carter").ToArray)
+        Dim crumbs As Crumbs = SignIn(contact, customer)
+        DesignTests.Open(crumbs, designID).chkPrintAll.Checked = True
         crumbs.butCrumb3.PerformClick()
+        Return crumbs
+    End Function
+
+    Public Sub SelectedRowsPrintOnSheetsInsideTheLabelOutlines()
+        Dim crumbs As Crumbs = PrintStep(5, 1002, 5, 9)
         Dim print As LabelPrint = crumbs.Controls.OfType(Of LabelPrint).Single
         Equal(9, Common._labelImages.Count, "label images")
         Equal("7", print.lblCount.Text, "labels per sheet of 6321-00-CLCOM")
         Dim sheets As New Sheets
         print._document.PrintController = sheets
         print.PrintPages()
-        Equal(2, sheets.Pages, "sheets for 9 labels")
+        Equal(2, sheets.Pages.Count, "sheets for 9 labels")
+        ' In hundredths of an inch the outline of slot n is at 76, 52 + 109 n, 965 wide and 102 high.
+        Dim slot = Function(x As Integer, y As Integer) Enumerable.Range(0, 7).Where(Function(n) New Rectangle(72, 48 + 109 * n, 973, 110).Contains(x, y)).DefaultIfEmpty(-1).First
+        Dim ink = (From x In Enumerable.Range(0, 550), y In Enumerable.Range(0, 425) Let c = sheets.Pages(0).GetPixel(x * 2, y * 2)
+                   Where c.A > 0 AndAlso CInt(c.R) + c.G + c.B < 600 Select slot(x * 2, y * 2)).ToList
+        Check(ink.Contains(0) AndAlso ink.Contains(6), "labels in the first and the last slot")
+        Check(Not ink.Contains(-1), "nothing printed outside the label outlines")
         print._document.PrintController = New StandardPrintController
         Answer("OK", "Yes")
         print.Print()
@@ -24,14 +34,31 @@ Module PrintTests
         Check(print.IsDisposed, "back to step 2 closes the print step")
     End Sub
 
-    ''' <summary>Takes the printed pages as bitmaps; no printer is needed.</summary>
+    Public Sub MultipleLabelSheetsKeepTheOpenedDesign()
+        Dim crumbs As Crumbs = PrintStep(2, 1001, 2, 1)
+        Equal(1, Common._multiLabelImages.Count, "the sibling's label")
+        Equal(2, Common._designID, "the design printed and logged")
+        crumbs.butCrumb2.PerformClick()
+        Equal("Design Name: Legal Folder", crumbs.lblInfoOne.Text, "back to the design")
+        Equal("CLIENT1", crumbs.Controls.OfType(Of Design).Single.DataGridView1.Rows(0).Cells(0).Value, "with its own rows")
+    End Sub
+
+    Public Sub PrintStepNeedsPrintCredits()
+        Answer("OK")
+        Dim crumbs As Crumbs = PrintStep(5, 1002, 5, 60)
+        Check(Seen.Last.StartsWith("You don't have enough print credits for this batch of labels."), Seen.Last)
+        Check(Not crumbs.Controls.OfType(Of LabelPrint).Any, "no print step")
+    End Sub
+
+    ''' <summary>Takes the printed pages as bitmaps of a letter sheet across, 100 pixels an inch.</summary>
     Private Class Sheets
         Inherits PrintController
-        Public Pages As Integer
+        Public Pages As New List(Of Bitmap)
 
         Public Overrides Function OnStartPage(ByVal document As PrintDocument, ByVal e As PrintPageEventArgs) As Graphics
-            Pages += 1
-            Return Graphics.FromImage(New Bitmap(1100, 850))
+            Pages.Add(New Bitmap(1100, 850))
+            Pages.Last.SetResolution(100, 100)
+            Return Graphics.FromImage(Pages.Last)
         End Function
     End Class
 End Module

@@ -15,6 +15,7 @@ Module Runner
         Root = args(0)
         DataFile = Path.Combine(Path.GetTempPath, "LabelData.xml")
         File.Copy(Path.Combine(Root, "stubs", "LabelService", "LabelData.xml"), DataFile, True)
+        GiveCredits(1001, 500)
         GiveCredits(1002, 52)
         StartService()
         Application.EnableVisualStyles()
@@ -22,8 +23,6 @@ Module Runner
         Try
             For Each type As Type In GetType(Runner).Assembly.GetTypes.Where(Function(t) t.Name.EndsWith("Tests")).OrderBy(Function(t) t.Name)
                 For Each test As MethodInfo In type.GetMethods(BindingFlags.Public Or BindingFlags.Static Or BindingFlags.DeclaredOnly)
-                    ' A second argument runs only the tests whose names contain it.
-                    If args.Length > 1 AndAlso Not (type.Name & "." & test.Name).Contains(args(1)) Then Continue For
                     Try
                         Dialogs.Clear()
                         test.Invoke(Nothing, Nothing)
@@ -95,6 +94,39 @@ Module Session
 
     Friend Function SplashOf(ByVal crumbs As Crumbs) As LabelSplash
         Return crumbs.Controls.OfType(Of LabelSplash).Single
+    End Function
+
+    ''' <summary>Hands a message to a control as the message loop does: keys are pre-processed first.</summary>
+    Private Sub Send(ByVal control As Control, ByVal msg As Integer, ByVal wParam As Integer, Optional ByVal lParam As Integer = 0)
+        Dim m As Message = Message.Create(control.Handle, msg, New IntPtr(wParam), New IntPtr(lParam))
+        If msg >= &H100 AndAlso msg <= &H102 AndAlso control.PreProcessControlMessage(m) = PreProcessControlState.MessageProcessed Then Exit Sub
+        GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(control, New Object() {m})
+    End Sub
+
+    ''' <summary>A left click at a point of the control, as the window receives it.</summary>
+    Friend Sub Click(ByVal control As Control, ByVal at As Point)
+        Send(control, &H201, 1, at.Y << 16 Or at.X)
+        Send(control, &H202, 0, at.Y << 16 Or at.X)
+        Pump(50)
+    End Sub
+
+    ''' <summary>A key pressed and released on the control that has the focus.</summary>
+    Friend Sub Press(ByVal window As Control, ByVal key As Keys)
+        Send(Focused(window), &H100, key)
+        Send(Focused(window), &H101, key)
+        Pump(20)
+    End Sub
+
+    ''' <summary>Characters typed into the control that has the focus.</summary>
+    Friend Sub Type(ByVal window As Control, ByVal text As String)
+        For Each c As Char In text
+            Send(Focused(window), &H102, AscW(c))
+        Next
+    End Sub
+
+    Private Function Focused(ByVal window As Control) As Control
+        Dim child As Control = window.Controls.Cast(Of Control).FirstOrDefault(Function(c) c.ContainsFocus)
+        Return If(child Is Nothing, window, Focused(child))
     End Function
 
     ''' <summary>Raises a control's event the way WinForms does, through its On... method.</summary>

@@ -20,19 +20,45 @@ Module ToolsTests
         Equal("Design Name: Patient Chart", crumbs.lblInfoOne.Text, "a design opens from the service after the reset")
     End Sub
 
-    Public Sub DataFilesAreConnectedReadOnlyOrImportedForEditing()
-        Dim folder As String = Path.Combine(Path.GetTempPath, "datafiles")
-        Directory.CreateDirectory(folder)
-        File.WriteAllLines(Path.Combine(folder, "clients.csv"), {"Client,Matter,Attorney", "ADAMS,1,""Carter, J.""", "BAKER,2,A. Lopez"})
-        File.WriteAllLines(Path.Combine(folder, "clients.txt"), {"CLARK" & vbTab & "3|J. Carter"})
-        Dim design As Design = DesignTests.Open(SignIn(5, 1002), 5)
-        design.OpenFileDialog1.FileName = Path.Combine(folder, "clients.csv")
+    Private Function FirstLetterColour(ByVal design As Design) As Integer
+        Return design.LabelWorkSpace1.PrintSizeLabelBitmap.GetPixel(80, 300).ToArgb
+    End Function
+
+    Private Function LetterColour(ByVal letter As String) As Integer
+        Dim c As DataRow = Common._colorMap.Select("ColorType='Letter' AND MatchString='" & letter & "'")(0)
+        Return Color.FromArgb(c("BackColorR"), c("BackColorG"), c("BackColorB")).ToArgb
+    End Function
+
+    Public Sub DataFileIsConnectedReadOnlyFromAnyRowForItsDesignOnly()
+        Dim csv As String = Path.Combine(Path.GetTempPath, "charts.csv")
+        File.WriteAllLines(csv, {"Last Name,First Name,Chart No,Year,Visit,Department,Date", "ADAMS,""Ann, Jr."",00000001,2026,00001,Oncology,12/15/2026", "BAKER,Bo,00000002,2026,00002,Oncology,12/15/2026"})
+        Directory.CreateDirectory(Common._localDataPath)
+        File.WriteAllLines(Common._localDataPath & "1.dat", {"SMITH~John", "JONES~Bob", "ZIMMER~Zoe"})
+        File.WriteAllLines(Common._localDataPath & "2.dat", {"LEGAL~1"})
+        Dim crumbs As Crumbs = SignIn(2, 1001)
+        Dim design As Design = DesignTests.Open(crumbs, 1)
+        Click(design.DataGridView1, DesignTests.Cell(design.DataGridView1, 1, 2))
+        design.OpenFileDialog1.FileName = csv
         Answer("Open", "Yes")
         design.butConnect.PerformClick()
-        Equal("Carter, J.", design.DataGridView1.Rows(0).Cells(2).Value, "quoted comma kept")
+        Equal("Ann, Jr.", design.DataGridView1.Rows(0).Cells(1).Value, "quoted comma kept")
         Equal(3, design.DataGridView1.RowCount, "header row skipped")
         Check(design.DataGridView1.ReadOnly AndAlso design.butConnect.Text = "Unconnect", "connected read-only")
-        design.butConnect.PerformClick()
+        Equal(LetterColour("A"), FirstLetterColour(design), "preview of the file's first row")
+        crumbs.butCrumb1.PerformClick()
+        design = DesignTests.Open(crumbs, 2)
+        Check(Not design.DataGridView1.ReadOnly AndAlso design.DataGridView1.Rows(0).Cells(0).Value = "LEGAL", "another design keeps its own rows")
+        crumbs.butCrumb1.PerformClick()
+        Answer("Yes")
+        design = DesignTests.Open(crumbs, 1)
+        Equal("ADAMS", design.DataGridView1.Rows(0).Cells(0).Value, "the connected file again")
+    End Sub
+
+    Public Sub ImportedDataFileCanBeEdited()
+        Dim folder As String = Path.Combine(Path.GetTempPath, "datafiles")
+        Directory.CreateDirectory(folder)
+        File.WriteAllLines(Path.Combine(folder, "clients.txt"), {"CLARK" & vbTab & "3|J. Carter"})
+        Dim design As Design = DesignTests.Open(SignIn(5, 1002), 5)
         design.OpenFileDialog1.FileName = Path.Combine(folder, "clients.txt")
         Answer("Open")
         design.butImport.PerformClick()

@@ -1,7 +1,3 @@
-Option Strict On
-Option Explicit On
-
-Imports System
 Imports System.Threading
 
 Namespace ServiceReference1

@@ -1,3 +1,4 @@
+' Stand-in for the label service, not the real service: the copy of its contract that the stand-in serves.
 Imports System.ServiceModel
 Imports System.Runtime.Serialization
 

@@ -1,9 +1,8 @@
-Imports System.ServiceModel
+' Stand-in for the label service, not the real service: its answers to the control's calls.
 
 ''' <summary>
 ''' The label service's answers, worked on the shared DataSet of Store.
 ''' </summary>
-<ServiceBehavior(IncludeExceptionDetailInFaults:=True)> _
 Public Class Service1
     Implements IService1
 
@@ -116,8 +115,7 @@ Public Class Service1
             For Each element As DataRow In Data.Tables("Element").Select("DesignID=" & DesignID)
                 height = Math.Max(height, element("Left") + Math.Max(element("Width"), 0))
             Next
-            ' The thumbnail is cut from a 5000 pixel wide render, 2 pixels a unit plus 30.
-            Return Math.Min(height, 2485)
+            Return height
         End SyncLock
     End Function
 

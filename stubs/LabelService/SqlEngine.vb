@@ -1,3 +1,4 @@
+' Stand-in for the label service's SQL Server database, not the real server: the SQL the TQ7 import sends.
 Imports System.Globalization
 Imports System.Text.RegularExpressions
 
@@ -24,7 +25,7 @@ End Class
 ''' subquery; SELECT @@IDENTITY; and EXEC SetupDesign. Anything else is an error.
 ''' </summary>
 Public Class SqlSession
-    Private Shared ReadOnly TokenPattern As New Regex("\[[^\]]*\]|'(?:[^']|'')*'|@@?\w+|-?\d+(?:\.\d+)?|\w+|<>|\S")
+    Private Shared ReadOnly TokenPattern As New Regex("\[[^\]]*\]|'(?:[^']|'')*'|@@?\w+|-?\d+(?:\.\d+)?|\w+|\S")
     Private _identity As Object = DBNull.Value
     Private _tokens As List(Of String)
     Private _position As Integer
@@ -102,7 +103,7 @@ Public Class SqlSession
                 Return New SqlResult With {.Count = rows.Count}
             Case "SELECT"
                 Return SelectRows()
-            Case "EXEC", "EXECUTE"
+            Case "EXEC"
                 Dim procedure As String = Name()
                 If procedure.ToUpper <> "SETUPDESIGN" Then Throw New SqlError(2812, "Could not find stored procedure '" & procedure & "'.")
                 Dim customerID As Object = Value()
@@ -174,8 +175,6 @@ Public Class SqlSession
         ElseIf token.StartsWith("@") Then
             If Not _parameters.ContainsKey(token) Then Throw New SqlError(137, "Must declare the scalar variable """ & token & """.")
             Return _parameters(token)
-        ElseIf token.ToUpper = "NULL" Then
-            Return DBNull.Value
         ElseIf Char.IsDigit(token.Last) Then
             If token.Contains(".") Then Return Double.Parse(token, CultureInfo.InvariantCulture)
             Return Integer.Parse(token, CultureInfo.InvariantCulture)

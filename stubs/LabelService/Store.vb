@@ -1,3 +1,4 @@
+' Stand-in for the label service's database, not the real one: the data that the stand-in serves.
 Imports System.IO
 
 ''' <summary>

@@ -1,3 +1,4 @@
+' Stand-in for the label service's SQL Server, not the real server: its TDS listener.
 Imports System.IO
 Imports System.Net
 Imports System.Net.Sockets
@@ -72,8 +73,6 @@ Public Class TdsServer
                         Catch ex As Exception
                             WriteError(w, If(TypeOf ex Is SqlError, CType(ex, SqlError).Number, 50000), ex.Message)
                         End Try
-                    Case &H6 ' attention
-                        WriteDone(w, &H20, 0)
                     Case Else
                         WriteError(w, 50000, "Unsupported request type " & type)
                 End Select
@@ -101,21 +100,10 @@ Public Class TdsServer
     Private Shared Function ReadValue(ByVal r As BinaryReader) As Object
         Dim type As Byte = r.ReadByte()
         Select Case type
-            Case &H26, &H68, &H6D, &H6F ' INTN, BITN, FLTN, DATETIMN
-                r.ReadByte()
-                Dim length As Integer = r.ReadByte()
-                If length = 0 Then Return DBNull.Value
-                Select Case type
-                    Case &H68 : Return r.ReadByte() <> 0
-                    Case &H6D : Return If(length = 8, r.ReadDouble(), r.ReadSingle())
-                    Case &H6F : Return New DateTime(1900, 1, 1).AddDays(r.ReadInt32()).AddMilliseconds(r.ReadUInt32() * 10 / 3)
-                End Select
-                Select Case length
-                    Case 1 : Return CInt(r.ReadByte())
-                    Case 2 : Return CInt(r.ReadInt16())
-                    Case 4 : Return r.ReadInt32()
-                    Case Else : Return r.ReadInt64()
-                End Select
+            Case &H26, &H68 ' INTN (int), BITN
+                r.ReadBytes(2) ' the type's length, then the value's
+                If type = &H68 Then Return r.ReadByte() <> 0
+                Return r.ReadInt32()
             Case &HE7, &HA5 ' NVARCHAR, BIGVARBINARY
                 Dim max As Integer = r.ReadUInt16()
                 If type = &HE7 Then r.ReadBytes(5)
@@ -168,12 +156,8 @@ Public Class TdsServer
     Private Shared Sub WriteType(ByVal w As BinaryWriter, ByVal type As Type)
         If type Is GetType(Integer) Then
             w.Write(New Byte() {&H26, 4})
-        ElseIf type Is GetType(Boolean) Then
-            w.Write(New Byte() {&H68, 1})
         ElseIf type Is GetType(Double) Then
             w.Write(New Byte() {&H6D, 8})
-        ElseIf type Is GetType(DateTime) Then
-            w.Write(New Byte() {&H6F, 8})
         ElseIf type Is GetType(Byte()) Then
             w.Write(New Byte() {&HA5, &HFF, &HFF})
         Else
@@ -208,17 +192,9 @@ Public Class TdsServer
         ElseIf type Is GetType(Integer) Then
             w.Write(CByte(4))
             w.Write(CInt(value))
-        ElseIf type Is GetType(Boolean) Then
-            w.Write(CByte(1))
-            w.Write(CByte(IIf(value, 1, 0)))
-        ElseIf type Is GetType(Double) Then
+        Else
             w.Write(CByte(8))
             w.Write(CDbl(value))
-        Else
-            Dim time As DateTime = value
-            w.Write(CByte(8))
-            w.Write(CInt((time.Date - New DateTime(1900, 1, 1)).TotalDays))
-            w.Write(CUInt(time.TimeOfDay.TotalMilliseconds * 3 / 10))
         End If
     End Sub
 

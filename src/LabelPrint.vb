@@ -543,6 +543,9 @@ Public Class LabelPrint
       End If
     Next
 
+    ' The Graphics goes before its sheet: libgdiplus crashes on one whose image is gone.
+    g.Dispose()
+
     ' This prints a partly filled last sheet. If the last label filled a sheet, done prevents an
     ' extra blank page.
     If Not done Then
@@ -555,7 +558,6 @@ Public Class LabelPrint
 
     End If
 
-    g.Dispose()
     GC.Collect()
   End Sub
 

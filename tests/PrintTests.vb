@@ -38,6 +38,8 @@ Module PrintTests
         Dim crumbs As Crumbs = PrintStep(2, 1001, 2, 1)
         Equal(1, Common._multiLabelImages.Count, "the sibling's label")
         Equal(2, Common._designID, "the design printed and logged")
+        ' Printed on the PDF printer, where a freed sheet ends the program.
+        crumbs.Controls.OfType(Of LabelPrint).Single.PrintPages()
         crumbs.butCrumb2.PerformClick()
         Equal("Design Name: Legal Folder", crumbs.lblInfoOne.Text, "back to the design")
         Equal("CLIENT1", crumbs.Controls.OfType(Of Design).Single.DataGridView1.Rows(0).Cells(0).Value, "with its own rows")

@@ -9,7 +9,7 @@ Imports System.Data.SqlClient
 ''' in place.
 ''' </summary>
 Public Class Convert2
-    Private _cn As New SqlClient.SqlConnection(If(Configuration.ConfigurationManager.AppSettings("ConnectionString"), "Data Source=203.0.113.10;Initial Catalog=MelteLio;User ID=<db-user>;Password=<db-password>;"))
+    Private _cn As New SqlClient.SqlConnection(If(System.Configuration.ConfigurationManager.AppSettings("ConnectionString"), "Data Source=203.0.113.10;Initial Catalog=MelteLio;User ID=<db-user>;Password=<db-password>;"))
     Private _path As String
     Private _convertDesignID As Integer
     Private _convertDesignName As String

@@ -16,4 +16,9 @@ Public Class Customers
         Me.DialogResult = Windows.Forms.DialogResult.OK
         Me.Close()
     End Sub
+
+    Private Sub Customers_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        ' A window-close request (Alt+F4, the window manager) would leave the control without one.
+        If Me.DialogResult <> Windows.Forms.DialogResult.OK Then e.Cancel = True
+    End Sub
 End Class

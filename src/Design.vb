@@ -353,7 +353,9 @@ Public Class Design
                     Dim list() As String
                     ' Lookup choices are stored as one string with CRLF between items.
                     list = Split(row("Data"), Chr(13) & Chr(10))  'vbCrLf
-                    col.DataSource = list
+                    ' Items, not a bound DataSource: Mono's bound list opens on the item last
+                    ' picked in any row instead of the cell's own value.
+                    col.Items.AddRange(list)
                     DataGridView1.Columns.Insert(row("FieldID"), col)
 
                 Case 13 '"Right justified"
@@ -853,7 +855,7 @@ Public Class Design
         DataGridView1.Invalidate()
         DrawTotals()
     End Sub
-    Private Sub DataGridView1_RowHeaderMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles DataGridView1.RowHeaderMouseClick
+    Private Sub DataGridView1_RowHeaderMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs)
 
         ' The row's highlight is cleared so a header click changes only the print tag, not the
         ' grid selection.
@@ -909,7 +911,8 @@ Public Class Design
         DrawTotals()
     End Sub
     Private Sub DataGridView1_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DataGridView1.MouseClick
-        ' For a click on a row header Mono raises only MouseClick, .NET only RowHeaderMouseClick.
+        ' A row-header click raises MouseClick, and on .NET RowHeaderMouseClick as well (Mono never
+        ' raises that one), so it reaches the header handler from here alone.
         Dim hit As DataGridView.HitTestInfo = DataGridView1.HitTest(e.X, e.Y)
         If hit.Type = DataGridViewHitTestType.RowHeader Then DataGridView1_RowHeaderMouseClick(sender, New DataGridViewCellMouseEventArgs(-1, hit.RowIndex, e.X, e.Y, e))
     End Sub

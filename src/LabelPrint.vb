@@ -32,11 +32,14 @@ Public Class LabelPrint
   Private _stock As DataRow
   Private _mouseOverVert As Boolean
   Public WithEvents _document As PrintDocument
+  ''' <summary>Mono gives the printer's default paper to the first PrintDocument of a process only.</summary>
+  Private Shared ReadOnly _printerDefaults As New PrintDocument
 #End Region
 
 #Region "Initialization"
   Public Sub New()
     _document = New PrintDocument
+    _document.DefaultPageSettings.PaperSize = _printerDefaults.DefaultPageSettings.PaperSize
 
     InitializeComponent()
   End Sub

@@ -29,7 +29,7 @@ Module CatalogTests
     End Sub
 
     Public Sub DescriptionIsSavedForUsersButNotForTheDemoAccount()
-        Dim Edit = Function(contact As Integer) As String
+        Dim edit = Function(contact As Integer) As String
                        Dim crumbs As Crumbs = SignIn(contact, 1001)
                        Dim box As TextBox = SplashOf(crumbs).panLabels.Controls.Find("txt1", False)(0)
                        box.Text = "Edited by contact " & contact
@@ -37,8 +37,8 @@ Module CatalogTests
                        SignOut(crumbs)
                        Return Common._service.GetDesignList(1001).Select("DesignID=1")(0)("Description")
                    End Function
-        Equal("Colour-coded patient chart end tab", Edit(1), "the demo account's description")
-        Equal("Edited by contact 2", Edit(2), "a user's description")
+        Equal("Colour-coded patient chart end tab", edit(1), "the demo account's description")
+        Equal("Edited by contact 2", edit(2), "a user's description")
     End Sub
 
     Public Sub DeleteKeyDeletesOnlyFromSecurityLevelTwo()

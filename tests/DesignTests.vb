@@ -13,14 +13,23 @@ Module DesignTests
         Return New Point(bounds.X + If(column < 0, 10, bounds.Width \ 2), bounds.Y + bounds.Height \ 2)
     End Function
 
-    Private Function OpenChart() As Design
+    Friend Function OpenChart() As Design
         Directory.CreateDirectory(Common._localDataPath)
         File.WriteAllText(Common._localDataPath & "1.dat", "SMITH~John~00012345~2026~00001~Oncology~12/15/2026")
         Return Open(SignIn(2, 1001), 1)
     End Function
 
     Public Sub StaffPickTheCustomerInTheCustomersDialog()
-        Answer("OK")
+        ' A window-close request first, as Alt+F4 or a window manager's close sends it.
+        Dim request As New Timer With {.Interval = 100}
+        AddHandler request.Tick, Sub()
+                                     Dim dialog As Customers = Application.OpenForms.OfType(Of Customers).SingleOrDefault
+                                     If dialog Is Nothing OrElse Not dialog.Visible Then Exit Sub
+                                     request.Stop()
+                                     dialog.Close()
+                                     Answer("OK")
+                                 End Sub
+        request.Start()
         Dim crumbs As Crumbs = SignIn(4, 1003)
         Equal(1001, Common._customerID, "customer picked (the first listed)")
         Equal("Account: ACME-001 - Acme Medical Clinic", crumbs.lblInfoTwo.Text, "customer shown")
@@ -33,9 +42,11 @@ Module DesignTests
         Equal("Last Name,First Name,Chart No,Year,Visit,Department,Date", String.Join(",", grid.Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.Name)), "columns")
         Equal("5,0,9,4,11,12,7", String.Join(",", grid.Columns.Cast(Of DataGridViewColumn).Select(Function(c) CInt(c.Tag))), "field types")
         Check(grid.Columns("Visit").ReadOnly, "auto increment is read-only")
-        Equal(3, CType(grid.Columns("Department"), DataGridViewComboBoxColumn).DataSource.Length, "lookup items")
+        Equal(3, CType(grid.Columns("Department"), DataGridViewComboBoxColumn).Items.Count, "lookup items")
         Equal(160, grid.Columns("Last Name").Width, "width from MaxLength")
         Equal("6321-00-CLCOM", Common._stock("ModelNo"), "stock of a single design")
+        Equal(15, design.LabelWorkSpace1.ElementTable.Rows.Count, "elements")
+        Check(design.LabelWorkSpace1.lblNewRow.Visible, "the empty preview's text")
         Equal("Palette: Default TAB", Common.ReadSetting("PaletteName1", ""), "palette")
         Check(design.lblTotals.Text.StartsWith("Total Rows: 0  |  Selected for Print: 0  |  Available Label Prints Left: 500"), design.lblTotals.Text)
         crumbs.butCrumb1.PerformClick()
@@ -46,16 +57,16 @@ Module DesignTests
     Public Sub EnteredRowIsFilledPreviewedAndSaved()
         Dim design As Design = Open(SignIn(2, 1001), 1)
         Dim grid As DataGridView = design.DataGridView1
-        Dim Type = Sub(column As String, text As String)
+        Dim enter = Sub(column As String, text As String)
                        grid.CurrentCell = grid.Rows(0).Cells(column)
                        grid.BeginEdit(True)
                        grid.EditingControl.Text = text
                        grid.EndEdit()
                    End Sub
-        Type("Last Name", "JONES")
-        Type("First Name", "Bob")
+        enter("Last Name", "JONES")
+        enter("First Name", "Bob")
         Equal("00001", grid.Rows(0).Cells("Visit").Value, "auto increment")
-        Type("Chart No", "42")
+        enter("Chart No", "42")
         Equal("00000042", grid.Rows(0).Cells("Chart No").Value, "zero fill")
         ' The angled first name starts at Left 590, baseline 170 (1180, 276 in print pixels).
         Dim label As Bitmap = design.LabelWorkSpace1.PrintSizeLabelBitmap
@@ -93,6 +104,19 @@ Module DesignTests
         ' The stacked department text (Left 1150, baseline 120) takes the dictionary's CAR colour.
         Dim label As Bitmap = design.LabelWorkSpace1.PrintSizeLabelBitmap
         Check((From x In Enumerable.Range(2300, 150), y In Enumerable.Range(150, 100) Where label.GetPixel(x, y).ToArgb = Color.FromArgb(200, 0, 0).ToArgb).Any, "department in its colour")
+    End Sub
+
+    Public Sub LookupCellLeftWithoutAPickKeepsItsValue()
+        Directory.CreateDirectory(Common._localDataPath)
+        File.WriteAllLines(Common._localDataPath & "5.dat", New String() {"ADAMS~1~J. Carter", "BAKER~2~A. Lopez", "CLARK~3~"})
+        Dim grid As DataGridView = Open(SignIn(5, 1002), 5).DataGridView1
+        For Each row As Integer In {1, 2}
+            Click(grid, Cell(grid, 2, row))
+            Click(grid, Cell(grid, 2, row))
+            Click(grid, Cell(grid, 0, 0))
+        Next
+        Equal("A. Lopez", grid.Rows(1).Cells(2).Value, "a cell's own value")
+        Equal("", CStr(grid.Rows(2).Cells(2).Value), "an empty cell")
     End Sub
 
     Public Sub SearchMakesTheFirstMatchCurrent()

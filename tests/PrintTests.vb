@@ -52,12 +52,25 @@ Module PrintTests
         Check(Not crumbs.Controls.OfType(Of LabelPrint).Any, "no print step")
     End Sub
 
+    Public Sub EveryPrintOfASessionIsOnThePrintersPaper()
+        For Each visit As Integer In {1, 2}
+            Dim print As LabelPrint = PrintStep(5, 1002, 5, 1).Controls.OfType(Of LabelPrint).Single
+            Dim sheets As New Sheets
+            print._document.PrintController = sheets
+            print.PrintPages()
+            ' The paper .ci/run gives the PDF printer.
+            Equal(PaperKind.Letter, sheets.Paper.Kind, "paper of print " & visit)
+        Next
+    End Sub
+
     ''' <summary>Takes the printed pages as bitmaps of a letter sheet across, 100 pixels an inch.</summary>
     Private Class Sheets
         Inherits PrintController
         Public Pages As New List(Of Bitmap)
+        Public Paper As PaperSize
 
         Public Overrides Function OnStartPage(ByVal document As PrintDocument, ByVal e As PrintPageEventArgs) As Graphics
+            Paper = e.PageSettings.PaperSize
             Pages.Add(New Bitmap(1100, 850))
             Pages.Last.SetResolution(100, 100)
             Return Graphics.FromImage(Pages.Last)

@@ -2,12 +2,6 @@ Imports ZXing
 
 ''' <summary>Job 13: the label render, barcodes, picking, nudging, adding and removing elements.</summary>
 Module RenderingTests
-    Private Function OpenChart() As Design
-        Directory.CreateDirectory(Common._localDataPath)
-        File.WriteAllText(Common._localDataPath & "1.dat", "SMITH~John~00012345~2026~00001~Cardiology~12/15/2026")
-        Return DesignTests.Open(SignIn(2, 1001), 1)
-    End Function
-
     Private Function Decode(ByVal image As Bitmap) As String
         Dim reader As New BarcodeReader
         reader.Options.PossibleFormats = New List(Of BarcodeFormat) From {BarcodeFormat.CODE_128}
@@ -17,7 +11,7 @@ Module RenderingTests
     End Function
 
     Public Sub LabelRendersColourCodesAndCode128FromTheRow()
-        Dim label As Bitmap = OpenChart().LabelWorkSpace1.PrintSizeLabelBitmap
+        Dim label As Bitmap = DesignTests.OpenChart().LabelWorkSpace1.PrintSizeLabelBitmap
         ' "S" is a Letter colour of the TAB palette; the box starts at Left 20 (40 px).
         Dim s As DataRow = Common._colorMap.Select("ColorType='Letter' AND MatchString='S'")(0)
         Equal(Color.FromArgb(255, s("BackColorR"), s("BackColorG"), s("BackColorB")).ToArgb, label.GetPixel(80, 300).ToArgb, "colour of the first letter")
@@ -25,7 +19,7 @@ Module RenderingTests
     End Sub
 
     Public Sub ClickSelectsAnElementAndArrowKeysNudgeIt()
-        Dim design As Design = OpenChart()
+        Dim design As Design = DesignTests.OpenChart()
         Dim picked As element = Nothing
         AddHandler design.LabelPanelClicked, Sub(el) picked = el
         ' Last name: Left 590, baseline 110, Height 70 in spec units; the preview is 0.4 px a unit.
@@ -40,7 +34,7 @@ Module RenderingTests
     End Sub
 
     Public Sub ElementsAreAddedAndRemoved()
-        Dim workspace As LabelWorkSpace = OpenChart().LabelWorkSpace1
+        Dim workspace As LabelWorkSpace = DesignTests.OpenChart().LabelWorkSpace1
         Dim count As Integer = workspace.ElementTable.Rows.Count
         Dim id As Integer = workspace.AddElement("text")
         Equal(count + 1, Common._service.GetDesignElements(1).Rows.Count, "added in the service")

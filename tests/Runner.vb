@@ -8,6 +8,8 @@ Imports System.Reflection
 Module Runner
     Friend Root As String
     Friend DataFile As String
+    ''' <summary>The first exception of the control's event handlers in the running test, which fails it.</summary>
+    Friend Raised As Exception
     Private _service As Process
 
     <STAThread()> _
@@ -19,13 +21,16 @@ Module Runner
         GiveCredits(1002, 52)
         StartService()
         Application.EnableVisualStyles()
+        AddHandler Application.ThreadException, Sub(sender, e) If Raised Is Nothing Then Raised = e.Exception
         Dim passed, failed As Integer
         Try
             For Each type As Type In GetType(Runner).Assembly.GetTypes.Where(Function(t) t.Name.EndsWith("Tests")).OrderBy(Function(t) t.Name)
                 For Each test As MethodInfo In type.GetMethods(BindingFlags.Public Or BindingFlags.Static Or BindingFlags.DeclaredOnly)
                     Try
                         Dialogs.Clear()
+                        Raised = Nothing
                         test.Invoke(Nothing, Nothing)
+                        If Raised IsNot Nothing Then Throw New TargetInvocationException(Raised)
                         If Dialogs.Unexpected IsNot Nothing Then Throw New TargetInvocationException(New Exception("unexpected message: " & Dialogs.Unexpected))
                         passed += 1
                         Console.WriteLine("PASS " & type.Name & "." & test.Name)

@@ -38,6 +38,8 @@ Module StartTests
             look.Start()
             ' The example host's own start; it returns when its page closes.
             Reflection.Assembly.Load("Host").EntryPoint.Invoke(Nothing, New Object() {New String() {"1", "2", "1001"}})
+            ' Without a service the control's events fail; the host writes that to standard error.
+            Raised = Nothing
             Check(shown, "firewall picture on the open page")
         Finally
             StartService()

@@ -1,57 +1,67 @@
 ''' <summary>Job 8: the Tools menu's refresh, reveal and reset; job 11: connecting to and importing data files.</summary>
 Module ToolsTests
-    Public Sub RefreshRedrawsThumbnailsRevealShowsTheFolderResetClearsEverything()
-        Dim crumbs As Crumbs = SignIn(3, 1001)
-        Dim splash As LabelSplash = SplashOf(crumbs)
+    Public Sub RefreshRedrawsTheThumbnails()
+        Dim splash As LabelSplash = SplashOf(SignIn(3, 1001))
         Dim thumbnail As String = Common._localDataPath & "1.splash.bmp"
         File.SetLastWriteTime(thumbnail, Now.AddDays(-1))
         splash.RefreshLabelCacheToolStripMenuItem.PerformClick()
         Check(File.GetLastWriteTime(thumbnail) > Now.AddMinutes(-1), "thumbnail redrawn")
+    End Sub
+
+    Public Sub RevealShowsTheStoragePath()
+        Dim splash As LabelSplash = SplashOf(SignIn(3, 1001))
         ' Mono starts explorer.exe from the current folder.
         Environment.CurrentDirectory = Path.Combine(Root, "stubs", "bin")
         Answer("Yes")
         splash.RevealStoragePathToolStripMenuItem.PerformClick()
         Equal(Common._localDataPath & vbNewLine & vbNewLine & "Open storage path?", Seen.Last, "storage path")
+    End Sub
+
+    Public Sub ResetClearsEverythingAndAPublishedPaletteStillOpens()
+        Dim crumbs As Crumbs = SignIn(3, 1001)
+        Dim palette As New StringWriter
+        Common._service.GetColorMap("TAB", "default").WriteXml(palette, XmlWriteMode.WriteSchema)
+        Common._service.PublishDesignColor(1, palette.ToString)
         Answer("Yes", "OK")
-        splash.ResetToFactorySettingsToolStripMenuItem.PerformClick()
+        SplashOf(crumbs).ResetToFactorySettingsToolStripMenuItem.PerformClick()
         Check(Not Directory.Exists(Common._localDataPath), "data folder deleted")
         Equal("none", Common.ReadSetting("Stock1", "none"), "settings deleted")
         DesignTests.Open(crumbs, 1)
-        Equal("Design Name: Patient Chart", crumbs.lblInfoOne.Text, "a design opens from the service after the reset")
+        Equal("Palette: Published Shared Design Specific", Common.ReadSetting("PaletteName1", ""), "the published palette, written to a new data folder")
     End Sub
 
-    Private Function FirstLetterColour(ByVal design As Design) As Integer
-        Return design.LabelWorkSpace1.PrintSizeLabelBitmap.GetPixel(80, 300).ToArgb
-    End Function
-
-    Private Function LetterColour(ByVal letter As String) As Integer
-        Dim c As DataRow = Common._colorMap.Select("ColorType='Letter' AND MatchString='" & letter & "'")(0)
-        Return Color.FromArgb(c("BackColorR"), c("BackColorG"), c("BackColorB")).ToArgb
-    End Function
-
-    Public Sub DataFileIsConnectedReadOnlyFromAnyRowForItsDesignOnly()
+    Private Function Charts() As String
         Dim csv As String = Path.Combine(Path.GetTempPath, "charts.csv")
         File.WriteAllLines(csv, {"Last Name,First Name,Chart No,Year,Visit,Department,Date", "ADAMS,""Ann, Jr."",00000001,2026,00001,Oncology,12/15/2026", "BAKER,Bo,00000002,2026,00002,Oncology,12/15/2026"})
+        Return csv
+    End Function
+
+    Public Sub DataFileIsConnectedReadOnlyFromAnyRow()
         Directory.CreateDirectory(Common._localDataPath)
         File.WriteAllLines(Common._localDataPath & "1.dat", {"SMITH~John", "JONES~Bob", "ZIMMER~Zoe"})
-        File.WriteAllLines(Common._localDataPath & "2.dat", {"LEGAL~1"})
-        Dim crumbs As Crumbs = SignIn(2, 1001)
-        Dim design As Design = DesignTests.Open(crumbs, 1)
+        Dim design As Design = DesignTests.Open(SignIn(2, 1001), 1)
         Click(design.DataGridView1, DesignTests.Cell(design.DataGridView1, 1, 2))
-        design.OpenFileDialog1.FileName = csv
+        design.OpenFileDialog1.FileName = Charts()
         Answer("Open", "Yes")
         design.butConnect.PerformClick()
         Equal("Ann, Jr.", design.DataGridView1.Rows(0).Cells(1).Value, "quoted comma kept")
         Equal(3, design.DataGridView1.RowCount, "header row skipped")
         Check(design.DataGridView1.ReadOnly AndAlso design.butConnect.Text = "Unconnect", "connected read-only")
-        Equal(LetterColour("A"), FirstLetterColour(design), "preview of the file's first row")
-        crumbs.butCrumb1.PerformClick()
-        design = DesignTests.Open(crumbs, 2)
-        Check(Not design.DataGridView1.ReadOnly AndAlso design.DataGridView1.Rows(0).Cells(0).Value = "LEGAL", "another design keeps its own rows")
-        crumbs.butCrumb1.PerformClick()
+        Dim a As DataRow = Common._colorMap.Select("ColorType='Letter' AND MatchString='A'")(0)
+        Equal(Color.FromArgb(a("BackColorR"), a("BackColorG"), a("BackColorB")).ToArgb, design.LabelWorkSpace1.PrintSizeLabelBitmap.GetPixel(80, 300).ToArgb, "preview of the file's first row")
+    End Sub
+
+    Public Sub ConnectedFileBelongsToItsDesign()
+        Common.WriteSetting("StoreType1", "File")
+        Common.WriteSetting("StorePath1", Charts())
+        Directory.CreateDirectory(Common._localDataPath)
+        File.WriteAllLines(Common._localDataPath & "2.dat", {"LEGAL~1"})
+        Dim crumbs As Crumbs = SignIn(2, 1001)
         Answer("Yes")
-        design = DesignTests.Open(crumbs, 1)
-        Equal("ADAMS", design.DataGridView1.Rows(0).Cells(0).Value, "the connected file again")
+        Equal("ADAMS", DesignTests.Open(crumbs, 1).DataGridView1.Rows(0).Cells(0).Value, "the file on opening its design")
+        crumbs.butCrumb1.PerformClick()
+        Dim design As Design = DesignTests.Open(crumbs, 2)
+        Check(Not design.DataGridView1.ReadOnly AndAlso design.DataGridView1.Rows(0).Cells(0).Value = "LEGAL", "another design keeps its own rows")
     End Sub
 
     Public Sub ImportedDataFileCanBeEdited()

@@ -32,14 +32,18 @@ Public Class LabelPrint
   Private _stock As DataRow
   Private _mouseOverVert As Boolean
   Public WithEvents _document As PrintDocument
-  ''' <summary>Mono gives the printer's default paper to the first PrintDocument of a process only.</summary>
-  Private Shared ReadOnly _printerDefaults As New PrintDocument
+  Private Shared ReadOnly _printerDefaults As PrintDocument
 #End Region
 
 #Region "Initialization"
+  Shared Sub New()
+    ' Made before any step 3's own document: Mono gives the printer's default paper to the first
+    ' PrintDocument of a process only.
+    _printerDefaults = New PrintDocument
+  End Sub
+
   Public Sub New()
     _document = New PrintDocument
-    _document.DefaultPageSettings.PaperSize = _printerDefaults.DefaultPageSettings.PaperSize
 
     InitializeComponent()
   End Sub
@@ -445,6 +449,7 @@ Public Class LabelPrint
     PrintDialog1.PrinterSettings.Copies = 1
     PrintDialog1.UseEXDialog = True
 
+    _document.DefaultPageSettings.PaperSize = _printerDefaults.DefaultPageSettings.PaperSize
     ' Orientation is set before the dialog opens so the dialog shows it.
     _document.DefaultPageSettings.Landscape = Not CBool(_stock("Portrait"))
     PrintDialog1.Document = _document

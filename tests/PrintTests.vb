@@ -57,7 +57,8 @@ Module PrintTests
             Dim print As LabelPrint = PrintStep(5, 1002, 5, 1).Controls.OfType(Of LabelPrint).Single
             Dim sheets As New Sheets
             print._document.PrintController = sheets
-            print.PrintPages()
+            Answer("OK", "Yes")
+            print.Print()
             ' The paper .ci/run gives the PDF printer.
             Equal(PaperKind.Letter, sheets.Paper.Kind, "paper of print " & visit)
         Next

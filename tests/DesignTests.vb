@@ -58,11 +58,11 @@ Module DesignTests
         Dim design As Design = Open(SignIn(2, 1001), 1)
         Dim grid As DataGridView = design.DataGridView1
         Dim enter = Sub(column As String, text As String)
-                       grid.CurrentCell = grid.Rows(0).Cells(column)
-                       grid.BeginEdit(True)
-                       grid.EditingControl.Text = text
-                       grid.EndEdit()
-                   End Sub
+                        grid.CurrentCell = grid.Rows(0).Cells(column)
+                        grid.BeginEdit(True)
+                        grid.EditingControl.Text = text
+                        grid.EndEdit()
+                    End Sub
         enter("Last Name", "JONES")
         enter("First Name", "Bob")
         Equal("00001", grid.Rows(0).Cells("Visit").Value, "auto increment")

@@ -179,6 +179,9 @@ Public Class Colors
 
         xmlColors = CType(designData.Rows(0)("Color"), String)
 
+        '* Keep the local palette for when the shared one is turned off
+        If Not IO.File.Exists(_localDataPath & _designID & ".local.color.xml") Then IO.File.Copy(_localDataPath & _designID & ".color.xml", _localDataPath & _designID & ".local.color.xml")
+
         '* Save color map to local file system
         WriteAllText(_localDataPath & _designID & ".color.xml", xmlColors)
 
@@ -327,6 +330,10 @@ Public Class Colors
     End Sub
 
     Private Sub LoadLocalPalette()
+        If IO.File.Exists(_localDataPath & _designID & ".local.color.xml") Then
+            IO.File.Copy(_localDataPath & _designID & ".local.color.xml", _localDataPath & _designID & ".color.xml", True)
+            IO.File.Delete(_localDataPath & _designID & ".local.color.xml")
+        End If
         _colorMap = New DataTable
         _colorMap.ReadXml(_localDataPath & _designID & ".color.xml")
         lblStatus.Text = ReadSetting("PaletteName" & _designID, "Unknown Palette Type")

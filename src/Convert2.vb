@@ -253,6 +253,8 @@ Public Class Convert2
         cmd.ExecuteNonQuery()
         cmd.CommandText = "DELETE FROM [DesignDictionary] WHERE [DesignID] = (SELECT DesignID FROM Design WHERE [DesignName]=@DesignName AND [CustomerID]=@CustomerID)"
         cmd.ExecuteNonQuery()
+        cmd.CommandText = "DELETE FROM [DesignDictionaryText] WHERE [DesignID] = (SELECT DesignID FROM Design WHERE [DesignName]=@DesignName AND [CustomerID]=@CustomerID)"
+        cmd.ExecuteNonQuery()
         _cn.Close()
         File.Delete(_localDataPath & CStr(_convertDesignID) & ".splash.bmp")
     End Sub

@@ -10,13 +10,19 @@ Public Class Crumbs
     Implements IObjectSafety
 
 #Region "Public sub"
+    ' The safety options the host has enabled; none until it asks for them.
+    Private _enabledSafety As IObjectSafetyOptions
+
     Public Function GetInterfaceSafetyOptions(ByRef riid As Guid, ByRef pdwSupportedOptions As IObjectSafetyOptions, ByRef pdwEnabledOptions As IObjectSafetyOptions) As IObjectSafetyReturnValues Implements IObjectSafety.GetInterfaceSafetyOptions
         pdwSupportedOptions = IObjectSafetyOptions.ForUntrustedCallers Or IObjectSafetyOptions.ForUntrustedData
-        pdwEnabledOptions = IObjectSafetyOptions.ForUntrustedCallers Or IObjectSafetyOptions.ForUntrustedData
+        pdwEnabledOptions = _enabledSafety
         Return IObjectSafetyReturnValues.Ok
     End Function
 
     Public Function SetInterfaceSafetyOptions(ByRef riid As Guid, ByVal dwOptionSetMask As Integer, ByVal dwEnabledOptions As Integer) As IObjectSafetyReturnValues Implements IObjectSafety.SetInterfaceSafetyOptions
+        ' Only the supported options can be enabled.
+        If (dwOptionSetMask And Not (IObjectSafetyOptions.ForUntrustedCallers Or IObjectSafetyOptions.ForUntrustedData)) <> 0 Then Return IObjectSafetyReturnValues.Fail
+        _enabledSafety = (_enabledSafety And Not dwOptionSetMask) Or (dwEnabledOptions And dwOptionSetMask)
         Return IObjectSafetyReturnValues.Ok
     End Function
 
@@ -61,6 +67,8 @@ Public Class Crumbs
             _service.GetStock("6321-00-CLCOM")
 
         Catch
+            ' Without the service the control shows this picture and calls the service no more.
+            _service = Nothing
             Dim pb As New PictureBox
             pb.Location = New Point(0, 0)
             pb.Size = Me.Size
@@ -86,7 +94,7 @@ Public Class Crumbs
         SessionID = BitConverter.ToInt32(bytes, 0) And Integer.MaxValue
 
         Me.Size = New Size(1008, 725)
-        _service.LogActivity(_contactID, ServiceReference1.ActionsEnum.SignIn, SessionID, Nothing, Nothing)
+        If _service IsNot Nothing Then _service.LogActivity(_contactID, ServiceReference1.ActionsEnum.SignIn, SessionID, Nothing, Nothing)
 
         Cursor = Cursors.Default
 
@@ -134,6 +142,7 @@ Public Class Crumbs
             Return _customerID
         End Get
         Set(ByVal value As Integer)
+            If _service Is Nothing Then Exit Property
             _contactInfo = _service.GetContactInfo(_contactID).Rows(0)
 
             'FORCES CUSTOMERS TO COME UP
@@ -187,7 +196,7 @@ Public Class Crumbs
     End Property
 
     Private Sub Crumbs_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
-        _service.LogActivity(_contactID, ServiceReference1.ActionsEnum.SignOut, SessionID, Nothing, Nothing)
+        If _service IsNot Nothing Then _service.LogActivity(_contactID, ServiceReference1.ActionsEnum.SignOut, SessionID, Nothing, Nothing)
     End Sub
 
     Private WithEvents _splash As LabelSplash

@@ -552,8 +552,8 @@ Public Class Design
 
             Case TypeOfField.ZeroFilled
                 ' The value is padded to the column's MaxInputLength, for example "42" with length
-                ' 6 becomes "000042".
-                DataGridView1.CurrentCell.Value = DataGridView1.CurrentCell.Value.ToString.PadLeft(CType(DataGridView1.Columns(DataGridView1.CurrentCell.ColumnIndex), DataGridViewTextBoxColumn).MaxInputLength, "0")
+                ' 6 becomes "000042". An empty cell stays empty.
+                If DataGridView1.CurrentCell.Value & "" <> "" Then DataGridView1.CurrentCell.Value = DataGridView1.CurrentCell.Value.ToString.PadLeft(CType(DataGridView1.Columns(DataGridView1.CurrentCell.ColumnIndex), DataGridViewTextBoxColumn).MaxInputLength, "0")
 
             Case TypeOfField.Increment
 

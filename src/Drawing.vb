@@ -642,7 +642,7 @@ Public Class Drawing
     Dim text As String = PrepareText()              'Prepare text for drawing
     Dim cleanBitMap As Bitmap = CreateCleanTextBitmap(text)   'Render text
     ' Compression happens before rotation, so it always acts on the unrotated width.
-    Dim textBitMap As Bitmap = CompressTextBitmap(cleanBitMap)
+    Dim textBitMap As Bitmap = CompressTextBitmap(cleanBitMap, text)
     Dim rotatedBitMap As Bitmap = RotateBitmap(textBitMap)
     _elementBitMap = rotatedBitMap                  'Output bitMap
 
@@ -899,19 +899,18 @@ Public Class Drawing
                           FontStyle.Regular, GraphicsUnit.Pixel)
       FreeFloat = -_element.Spec("fontHeight") * 0.2
     Else
-      ' Choose gives a scale only for 1 to 3 characters; for other lengths it returns Nothing,
-      ' which multiplies to a size of 0.
+      ' Choose gives a scale for 1 to 3 characters; longer text takes the scale of 3.
       fontBase = New Font("Dfile Oline Front", _
-                          _element.Spec("fontHeight") * 2 * Choose(text.Length, 0.975, 0.35, 0.27), _
+                          _element.Spec("fontHeight") * 2 * Choose(Math.Min(text.Length, 3), 0.975, 0.35, 0.27), _
                           FontStyle.Regular, GraphicsUnit.Pixel)
       fontOutline = New Font("Dfile Oline Back", _
-                             _element.Spec("fontHeight") * 2 * Choose(text.Length, 0.975, 0.35, 0.27), _
+                             _element.Spec("fontHeight") * 2 * Choose(Math.Min(text.Length, 3), 0.975, 0.35, 0.27), _
                              FontStyle.Regular, GraphicsUnit.Pixel)
       fontFore = New Font("TAB Foreground", _
-                          _element.Spec("fontHeight") * 2 * Choose(text.Length, 0.9, 0.35, 0.27), _
+                          _element.Spec("fontHeight") * 2 * Choose(Math.Min(text.Length, 3), 0.9, 0.35, 0.27), _
                           FontStyle.Regular, GraphicsUnit.Pixel)
       fontBack = New Font("TAB Background", _
-                          _element.Spec("fontHeight") * 2 * Choose(text.Length, 0.9, 0.35, 0.27), _
+                          _element.Spec("fontHeight") * 2 * Choose(Math.Min(text.Length, 3), 0.9, 0.35, 0.27), _
                           FontStyle.Regular, GraphicsUnit.Pixel)
       ' This pushes multi-character text down by the fraction (1 - 1/length) of the font height;
       ' for example, height 60 and 3 characters give 40, and one character gives 0. Legacy text is
@@ -1027,18 +1026,18 @@ Public Class Drawing
     Return bitmap
 
   End Function
-  Private Function CompressTextBitmap(ByVal cleanBitMap As Bitmap) As Bitmap
+  Private Function CompressTextBitmap(ByVal cleanBitMap As Bitmap, ByVal text As String) As Bitmap
     'compress text depending on the type of text compressing.
     'not valid for compression
-    If _element.Spec("DictionaryType") = 1 And _element.ParsedString.Length > 1 Then
+    If _element.Spec("DictionaryType") = 1 And text.Length > 1 Then
       Return cleanBitMap
     End If
 
-    If _element.ParsedString.ToUpper = "I" Then
+    If text.ToUpper = "I" Then
       Return cleanBitMap
     End If
 
-    If _element.ParsedString.ToUpper = "|" Then
+    If text.ToUpper = "|" Then
       Return cleanBitMap
     End If
 
@@ -1054,7 +1053,7 @@ Public Class Drawing
     ' and dest is the part of cleanBitMap that is read. The target is fontWidth*2 × length × 1.1
     ' wide and fontHeight*2 tall; for example, fontWidth 20, fontHeight 30 and "AB" give 88 × 60.
     Dim src As New Rectangle(0, 0, _
-                             _element.Spec("fontWidth") * 2 * _element.ParsedString.Length * 1.1, _
+                             _element.Spec("fontWidth") * 2 * text.Length * 1.1, _
                              _element.Spec("fontHeight") * 2)
     Dim dest As New Rectangle(0, 0, cleanBitMap.Width, cleanBitMap.Height)
 
@@ -1064,7 +1063,7 @@ Public Class Drawing
 
     ' For "1" the read area is 1.2 times the clean bitmap's width, so the glyph fills a smaller
     ' share of the target than other characters do.
-    If _element.ParsedString.ToUpper = "1" Then
+    If text.ToUpper = "1" Then
       dest.Width *= 1.2
       g.DrawImage(cleanBitMap, _
                 src, dest, GraphicsUnit.Pixel)

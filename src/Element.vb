@@ -403,34 +403,35 @@ Public Class element
     End Sub
 
     ''' <summary>
-    ''' Accepts only English abbreviations, in any case. Anything else returns 0.
+    ''' Accepts the abbreviations of every language that ProcessTextFlags writes, in any case.
+    ''' Anything else returns 0.
     ''' </summary>
     Private Function GetMonth(ByVal month As String) As Integer
 
         Select Case month.ToUpper
-            Case "JAN"
+            Case "JAN", "ENE", "GEN"
                 Return 1
-            Case "FEB"
+            Case "FEB", "FÉV"
                 Return 2
-            Case "MAR"
+            Case "MAR", "MAA", "MRZ"
                 Return 3
-            Case "APR"
+            Case "APR", "AVR", "ABR"
                 Return 4
-            Case "MAY"
+            Case "MAY", "MAI", "MEI", "MAG"
                 Return 5
-            Case "JUN"
+            Case "JUN", "JUI", "GIU"
                 Return 6
-            Case "JUL"
+            Case "JUL", "LUG"
                 Return 7
-            Case "AUG"
+            Case "AUG", "AÔU", "AGO", "AG"
                 Return 8
-            Case "SEP"
+            Case "SEP", "SET"
                 Return 9
-            Case "OCT"
+            Case "OCT", "OKT", "OTT"
                 Return 10
             Case "NOV"
                 Return 11
-            Case "DEC"
+            Case "DEC", "DÉC", "DIC", "DEZ"
                 Return 12
             Case Else
                 Return 0

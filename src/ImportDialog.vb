@@ -1,6 +1,10 @@
 Public Class ImportDialog
 
+    ' The store type when the dialog opened, kept again unless the choice is confirmed with OK.
+    Private _storeTypeOnLoad As String
+
     Private Sub ImportDialog_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        _storeTypeOnLoad = Common._storeType
         ' Any other value, including an unset one, leaves every option unchecked.
         Select Case Common._storeType
             Case "Local"
@@ -27,6 +31,10 @@ Public Class ImportDialog
     Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
         Me.DialogResult = Windows.Forms.DialogResult.Cancel
         Me.Close()
+    End Sub
+
+    Private Sub ImportDialog_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+        If Me.DialogResult <> Windows.Forms.DialogResult.OK Then Common._storeType = _storeTypeOnLoad
     End Sub
 
     Private Sub butFile_Click(ByVal sender As Object, ByVal e As EventArgs) Handles butFile.Click

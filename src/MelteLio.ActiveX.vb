@@ -19,6 +19,7 @@ End Interface
 Public Enum IObjectSafetyReturnValues As Integer
     Ok = &H0
     NoInterface = &H80004004
+    Fail = &H80004005
 End Enum
 
 ''' <summary>

@@ -31,9 +31,9 @@ Public Class SheetSelector
         ' When the file is absent the list stays empty and no connection is created.
         If Not File.Exists(Common._storePath) Then
         Else
-            ' The test looks for ".xlsx" anywhere in the path; every other file opens through Jet
+            ' A .xlsx file, in any case, opens through ACE; every other file opens through Jet
             ' as an Excel 8.0 workbook.
-            If Common._storePath.Contains(".xlsx") Then
+            If Path.GetExtension(Common._storePath).ToLower = ".xlsx" Then
                 _cn = New OleDbConnection("Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & Common._storePath & ";Extended Properties='Excel 12.0 Xml;HDR=YES';")
             Else
                 ' HDR=Yes reads the first row as column names; IMEX=1 reads mixed-type columns as

@@ -66,6 +66,10 @@ Module DesignTests
         enter("Last Name", "JONES")
         enter("First Name", "Bob")
         Equal("00001", grid.Rows(0).Cells("Visit").Value, "auto increment")
+        grid.CurrentCell = grid.Rows(0).Cells("Chart No")
+        grid.BeginEdit(True)
+        grid.EndEdit()
+        Equal("", CStr(grid.Rows(0).Cells("Chart No").Value), "zero fill left without a value")
         enter("Chart No", "42")
         Equal("00000042", grid.Rows(0).Cells("Chart No").Value, "zero fill")
         ' The angled first name starts at Left 590, baseline 170 (1180, 276 in print pixels).

@@ -46,6 +46,7 @@ Module ImportTests
         Import("Chart.def")
         Equal(chartID, DesignID("Chart"), "the same design")
         Equal(7, Common._service.GetDesignElements(chartID).Rows.Count, "elements replaced, not doubled")
+        Equal(1, Common._service.GetDictionaryText(chartID).Rows.Count, "dictionary text colours replaced, not doubled")
         Check(New Bitmap(thumbnail).Width > 10, "the thumbnail is drawn again")
     End Sub
 

@@ -36,6 +36,12 @@ Module LibraryTests
         Dim supported, enabled As IObjectSafetyOptions
         Dim crumbs As New Crumbs
         Equal(IObjectSafetyReturnValues.Ok, crumbs.GetInterfaceSafetyOptions(Guid.Empty, supported, enabled), "answer")
-        Equal(IObjectSafetyOptions.ForUntrustedCallers Or IObjectSafetyOptions.ForUntrustedData, enabled, "safe for untrusted callers and data")
+        Equal(0, CInt(enabled), "nothing enabled before the host asks")
+        ' A page's host asks for scripting (IDispatch), then for initialisation (IPersistPropertyBag).
+        Equal(IObjectSafetyReturnValues.Ok, crumbs.SetInterfaceSafetyOptions(New Guid("00020400-0000-0000-C000-000000000046"), 1, 1), "scripting")
+        Equal(IObjectSafetyReturnValues.Ok, crumbs.SetInterfaceSafetyOptions(New Guid("37D84F60-42CB-11CE-8135-00AA004BB851"), 2, 2), "initialisation")
+        Equal(IObjectSafetyReturnValues.Fail, crumbs.SetInterfaceSafetyOptions(Guid.Empty, IObjectSafetyOptions.UsesSecurityManager, IObjectSafetyOptions.UsesSecurityManager), "an option it does not support")
+        crumbs.GetInterfaceSafetyOptions(Guid.Empty, supported, enabled)
+        Equal(IObjectSafetyOptions.ForUntrustedCallers Or IObjectSafetyOptions.ForUntrustedData, enabled, "safe for untrusted callers and data, as asked")
     End Sub
 End Module

@@ -42,5 +42,13 @@ Module PaletteTests
         colors.btnPublish.PerformClick()
         Check(colors.chkSharedPalette.Checked, "shared palette in use")
         Check(Common._service.GetDesign(1).Rows(0)("Color").ToString <> "", "published to the design")
+        Dim box As CheckBox = colors.chkSharedPalette
+        Click(box, New Point(5, 5))
+        Items(colors)(0).nupRed.Value = 17
+        colors.radLetter.Checked = True
+        Click(box, New Point(5, 5))
+        Check(Items(colors)(0).nupRed.Value <> 17, "the shared palette")
+        Click(box, New Point(5, 5))
+        Equal(17, CInt(Items(colors)(0).nupRed.Value), "the local palette again")
     End Sub
 End Module

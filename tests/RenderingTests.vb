@@ -18,6 +18,28 @@ Module RenderingTests
         Equal("00012345", Decode(label.Clone(New Rectangle(2900, 250, 700, 200), label.PixelFormat)), "Code 128 of the chart number")
     End Sub
 
+    Public Sub ConstantTextLongOutlineTextAndTranslatedMonthsRender()
+        Dim design As Design = DesignTests.OpenChart()
+        Dim row As DataGridViewRow = design.DataGridView1.Rows(0)
+        Dim spec = Function(id As Integer) design.LabelWorkSpace1.ElementTable.Select("ElementID=" & id)(0)
+        ' Each change of a cell redraws the elements of its column.
+        spec(14)("ConstantData") = "AB"
+        spec(14)("FontWidth") = 20
+        row.Cells("Date").Value = Nothing
+        spec(4)("DataLength") = 5
+        spec(4)("DictionaryType") = 1
+        row.Cells("Last Name").Value = "JONES"
+        ' The year box coloured by month, with French month names: "02" is FÉV.
+        spec(5)("CodedRectFlags") = 1
+        spec(5)("TextFlags") = 18
+        spec(5)("DataOffset") = 0
+        row.Cells("Year").Value = "02"
+        Dim label As Bitmap = design.LabelWorkSpace1.PrintSizeLabelBitmap
+        Check((From x In Enumerable.Range(2300, 200), y In Enumerable.Range(316, 80) Where label.GetPixel(x, y).A > 0).Any, "constant text without a value")
+        Dim february As DataRow = Common._colorMap.Select("IndexValue=109")(0)
+        Equal(Color.FromArgb(255, february("BackColorR"), february("BackColorG"), february("BackColorB")).ToArgb, label.GetPixel(790, 300).ToArgb, "colour of February")
+    End Sub
+
     Public Sub ClickSelectsAnElementAndArrowKeysNudgeIt()
         Dim design As Design = DesignTests.OpenChart()
         Dim picked As element = Nothing

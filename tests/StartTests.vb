@@ -36,12 +36,15 @@ Module StartTests
                                       page.Close()
                                   End Sub
             look.Start()
+            ' The host writes the control's errors to standard error.
+            Dim errors As New StringWriter
+            Console.SetError(errors)
             ' The example host's own start; it returns when its page closes.
             Reflection.Assembly.Load("Host").EntryPoint.Invoke(Nothing, New Object() {New String() {"1", "2", "1001"}})
-            ' Without a service the control's events fail; the host writes that to standard error.
-            Raised = Nothing
             Check(shown, "firewall picture on the open page")
+            Equal("", errors.ToString, "errors without the service")
         Finally
+            Console.SetError(New StreamWriter(Console.OpenStandardError) With {.AutoFlush = True})
             StartService()
             Common._service = Common.GetMelteLioService()
         End Try

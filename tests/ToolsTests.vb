@@ -74,5 +74,10 @@ Module ToolsTests
         design.butImport.PerformClick()
         Equal("CLARK,3,J. Carter", String.Join(",", design.DataGridView1.Rows(0).Cells.Cast(Of DataGridViewCell).Select(Function(c) c.Value)), "tab and pipe separated")
         Check(Not design.DataGridView1.ReadOnly, "imported rows can be edited")
+        Dim dialog As New ImportDialog
+        dialog.Show()
+        dialog.radFile.Checked = True
+        dialog.Cancel_Button.PerformClick()
+        Equal("Local", Common._storeType, "storage choice cancelled")
     End Sub
 End Module

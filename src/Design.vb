@@ -439,8 +439,9 @@ Public Class Design
 
             If fieldData IsNot Nothing Then
                 For Each row As String() In fieldData
-                    ' Each string array fills the columns in order.
-                    DataGridView1.Rows.Add(row)
+                    ' Each string array fills the columns in order; values past the last column, as
+                    ' in rows saved while the design had more fields, are left out.
+                    DataGridView1.Rows.Add(row.Take(DataGridView1.ColumnCount).ToArray)
                 Next
             End If
 
@@ -991,9 +992,10 @@ Public Class Design
 
         For Each width As String In widths.Split(",")
             If width = "" Then Continue For
+            ' A saved list can hold more entries than the design now has columns.
+            If i >= DataGridView1.Columns.Count Then Exit For
 
-            ' Entries are applied by position, so a saved list with more entries than there are
-            ' columns indexes past the end. Each assignment raises ColumnWidthChanged, which
+            ' Entries are applied by position. Each assignment raises ColumnWidthChanged, which
             ' rewrites the setting with the current widths.
             DataGridView1.Columns(i).Width = width
             i += 1

@@ -123,6 +123,15 @@ Module DesignTests
         Equal("", CStr(grid.Rows(2).Cells(2).Value), "an empty cell")
     End Sub
 
+    Public Sub RowsAndWidthsSavedWithAFieldMoreOpenInTheColumnsThereAre()
+        Directory.CreateDirectory(Common._localDataPath)
+        File.WriteAllText(Common._localDataPath & "5.dat", "ADAMS~1~J. Carter~Room 4")
+        Common.WriteSetting("ColumnWidths5", "100,60,120,80")
+        Dim grid As DataGridView = Open(SignIn(5, 1002), 5).DataGridView1
+        Equal("ADAMS,1,J. Carter", String.Join(",", grid.Rows(0).Cells.Cast(Of DataGridViewCell).Select(Function(c) c.Value)), "row")
+        Equal(120, grid.Columns(2).Width, "width of the last column")
+    End Sub
+
     Public Sub SearchMakesTheFirstMatchCurrent()
         Dim design As Design = OpenChart()
         design.txtSearch.Text = "0001234"

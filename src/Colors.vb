@@ -36,6 +36,10 @@ Public Class Colors
         If _colorMap Is Nothing Then Exit Sub
         If _colorMap.Rows.Count = 0 Then Exit Sub
 
+        ' The items of the last list are disposed as they leave the panel.
+        For Each oldItem As Control In panColors.Controls.Cast(Of Control).ToArray
+            oldItem.Dispose()
+        Next
         panColors.Controls.Clear()
         GC.Collect()
 
@@ -174,6 +178,7 @@ Public Class Colors
         If (IsDBNull(designData.Rows(0)("Color"))) Then
             MessageBox.Show("The shared palette has not been set.  Please select, load and customize a palette as necessary, then use the 'Publish Current Palette' button to share the palette with other users for this design.", "No Shared Palette Exists", MessageBoxButtons.OK, MessageBoxIcon.Information)
             chkSharedPalette.Checked = False
+            WriteSetting("SharedPalette" & _designID, False)
             Exit Sub
         End If
 

@@ -50,6 +50,8 @@ Public Class Convert2
                         ' instance's _path and design fields.
                         Dim c2 As New Convert2
                         Dim cid As Integer = c2.Convert(customerID, _path & "\" & designFileName)
+                        ' A design missing from the folder is not converted and joins no set.
+                        If cid = 0 Then Continue For
 
                         ' Only the first listed design gets the default stock, both in the Design
                         ' row and in the local setting keyed by its ID.
@@ -175,14 +177,14 @@ Public Class Convert2
 
     ''' <summary>
     ''' Opening the design with its workspace hidden renders the preview image. Any exception is
-    ''' swallowed, so a failed preview never fails the import.
+    ''' swallowed, so a failed preview never fails the import; the design is disposed either way.
     ''' </summary>
     Private Sub CreateSampleLabelBitmap()
         Try
-            Dim d As New Design
-            d.LabelWorkSpace1.Visible = False
-            d.OpenDesign(_convertDesignID, _convertDesignName, True)
-            d.Dispose()
+            Using d As New Design
+                d.LabelWorkSpace1.Visible = False
+                d.OpenDesign(_convertDesignID, _convertDesignName, True)
+            End Using
         Catch
         End Try
     End Sub
@@ -284,6 +286,7 @@ Public Class Convert2
         Dim t As TextReader
         t = File.OpenText(_path & _convertDesignName & ".dat")
         Dim sampleDat As String = t.ReadLine()
+        t.Close()
         If sampleDat Is Nothing OrElse sampleDat.Length = 0 Then Exit Sub
         Dim dcmd As SqlCommand = New SqlClient.SqlCommand
         dcmd.Connection = _cn
@@ -359,7 +362,7 @@ Public Class Convert2
                 ' The column holds an editable flag, so it is inverted. "1" stores ReadOnly =
                 ' False.
                 cmd.Parameters.AddWithValue("@ReadOnly", Not CBool(Mid(l, 25, 2)))
-                If l.Length > 33 Then
+                If l.Length >= 33 Then
                     cmd.Parameters.AddWithValue("@DefaultValue", Mid(l, 33, 100))
                 Else
                     cmd.Parameters.AddWithValue("@DefaultValue", "")

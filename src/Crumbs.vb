@@ -56,7 +56,7 @@ Public Class Crumbs
             End If
         Catch
             MessageBox.Show("Unable to create storage directory. " & _localDataPath)
-            Debugger.Break()
+            If Debugger.IsAttached Then Debugger.Break()
         End Try
     End Sub
 

@@ -522,11 +522,11 @@ Public Class Design
         End If
 
 
-        ' RowCount - 1 leaves out the trailing new-row placeholder. "Reprint Credits" is always
-        ' shown as the literal 0. The field length part appears only while a text cell is being
-        ' edited.
+        ' The new-row placeholder, which a read-only grid does not have, is left out. "Reprint
+        ' Credits" is always shown as the literal 0. The field length part appears only while a
+        ' text cell is being edited.
         lblTotals.Text = String.Format("Total Rows: {0}{4}  |  Selected for Print: {1}  |  Available Label Prints Left: {2}  |  Reprint Credits: {3}", _
-                                       DataGridView1.RowCount - 1, _
+                                       DataGridView1.Rows.Cast(Of DataGridViewRow).Count(Function(r) Not r.IsNewRow), _
                                        CountRowsToPrint(), _
                                        PrintCredits - CountRowsToPrint(), _
                                        0, _
@@ -627,7 +627,9 @@ Public Class Design
                 LabelWorkSpace1.PrintSizeLabelBitmap.Save(labelImagePath)
                 _labelImages.Add(labelImagePath)
 
-                If CType(_stock.Item("Multiplelabel"), Boolean) Then
+                ' A design that is not part of a set, such as one given multi-label stock in the
+                ' print step, has no sibling and so no extra labels.
+                If CType(_stock.Item("Multiplelabel"), Boolean) AndAlso mulitPanel.ElementTable IsNot Nothing Then
 
                     mulitPanel.LabelData(row.Index, DataGridView1.Rows(row.Index))
                     Dim labelImagePath2 As String = _localDataPath & "MELTELIOMULTI" & "-" & row.Index & ".BMP"
@@ -638,6 +640,7 @@ Public Class Design
             End If
         Next
 
+        If mulitPanel IsNot Nothing Then mulitPanel.Dispose()
         mulitPanel = Nothing
 
         Me.Cursor = Cursors.Arrow
@@ -715,6 +718,7 @@ Public Class Design
                 _storeType = "Local"
                 DataGridView1.Rows.Clear()
                 DataGridView1.ReadOnly = False
+                butSave.Visible = True
                 butConnect.Text = "Connect"
                 lblDataStatus.Text = "Enter Label Data"
                 SetFirstCell()
@@ -920,8 +924,8 @@ Public Class Design
     Private Sub DataGridView1_RowPostPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowPostPaintEventArgs) Handles DataGridView1.RowPostPaint
 
 
-        ' The last visible row, normally the new-row placeholder, gets no print icon or number.
-        If e.IsLastVisibleRow Then
+        ' The new-row placeholder gets no print icon or number.
+        If DataGridView1.Rows(e.RowIndex).IsNewRow Then
             Exit Sub
         End If
 

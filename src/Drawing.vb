@@ -17,6 +17,7 @@ Public Class Drawing
 
     _element = element
     CreateGraphicsSurface()
+    Dim surface As Bitmap = _elementBitMap
     DrawBackGround()
     DrawStripes()
     DrawBorder()
@@ -35,8 +36,9 @@ Public Class Drawing
         DrawLine()
     End Select
 
-    ' Only the graphics is released; the returned bitmap belongs to the caller.
+    ' The graphics and a replaced surface are released; the returned bitmap belongs to the caller.
     _elementGraphics.Dispose()
+    If surface IsNot _elementBitMap Then surface.Dispose()
     Return _elementBitMap
 
   End Function
@@ -89,8 +91,11 @@ Public Class Drawing
     Dim buf As Byte() = _element.Spec("Bitmap")
     ' Copying into a new Bitmap detaches the result from the stream, which GDI+ otherwise needs
     ' open for the image's lifetime. Bytes that are not an image make FromStream throw.
-    Dim im As Image = Image.FromStream(New MemoryStream(buf))
+    Dim stream As New MemoryStream(buf)
+    Dim im As Image = Image.FromStream(stream)
     Dim bm As New Bitmap(im)
+    im.Dispose()
+    stream.Dispose()
     _elementBitMap = bm
     ' Unlike the other outputs, which are 508 dpi, this bitmap is tagged 300 dpi.
     _elementBitMap.SetResolution(300, 300)
@@ -534,10 +539,13 @@ Public Class Drawing
     ' Drawing one pixel past the target on each axis spreads the source over the full target; the
     ' overshoot is clipped.
     g.DrawImage(_elementBitMap, 0, 0, bitmapForCrop.Width + 1, bitmapForCrop.Height + 1)
+    g.Dispose()
+    _elementBitMap.Dispose()
     _elementBitMap = bitmapForCrop
 
     Dim rectange As New Rectangle(0, 0, _elementBitMap.Width, 100)
     _elementBitMap = _elementBitMap.Clone(rectange, Imaging.PixelFormat.Undefined)
+    bitmapForCrop.Dispose()
 
   End Sub
   Private Sub WriteBarCode3of9()
@@ -574,6 +582,8 @@ Public Class Drawing
     textGraphics.DrawString(barcode, _
                             barcodeFont, _
                             Brushes.Black, 0, 0)
+    textGraphics.Dispose()
+    barcodeFont.Dispose()
 
     _elementBitMap = textBitMap
 
@@ -601,7 +611,7 @@ Public Class Drawing
     Dim s As String = barcode.Trim
 
     'Calculate the check digit
-    If IsNumeric(s) And Not (s.Contains(".")) Then
+    If s.All(Function(ch) ch >= "0"c And ch <= "9"c) Then
       'Numeric barcodes are checksummed by adding the value of each digit
       Dim a, b As Integer
       ' Digits have the same value as their charMap index, so this path gives the same sum as the
@@ -765,7 +775,7 @@ Public Class Drawing
   End Function
   Private Function DrawStackedTextHorizontal(ByVal text As String) As Bitmap
 
-    If _element.Spec("ElementID") = 170845 Then Stop
+    If Debugger.IsAttached AndAlso _element.Spec("ElementID") = 170845 Then Stop
 
     Dim foreBrush As Brush = CreateTextBrush()
     Dim backColor As Color = CalcBackColor()

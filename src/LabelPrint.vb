@@ -49,6 +49,12 @@ Public Class LabelPrint
   End Sub
 
   Private Sub LabelPrint_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+    ' Dispose can come twice, when step 3 is left and then opened again.
+    If _sheets IsNot Nothing Then
+      For Each bmp As Bitmap In _sheets.Concat(_halfSheets)
+        bmp.Dispose()
+      Next
+    End If
     _sheets = Nothing
     _halfSheets = Nothing
     _activeSheet = Nothing
@@ -127,6 +133,7 @@ Public Class LabelPrint
 
     _labelHeight = labelImage.Height
     _labelWidth = labelImage.Width
+    labelImage.Dispose()
 
     If lblCount.Text = "" Then Exit Sub
     ' These guards keep a zero-sized Bitmap from being created, which would throw.
@@ -188,9 +195,11 @@ Public Class LabelPrint
       'place a watermark behind it
 
       If _contactInfo("SecurityLevel") = 0 Then
-        g.DrawString("SAMPLE", _
-               New Font("Arial", 60), Brushes.Pink, _
-                0, CInt(CDbl(labelIndex * nupVert.Value) * 2))
+        Using sampleFont As New Font("Arial", 60)
+          g.DrawString("SAMPLE", _
+                 sampleFont, Brushes.Pink, _
+                  0, CInt(CDbl(labelIndex * nupVert.Value) * 2))
+        End Using
       End If
 
       'draw extra label on non-printing margins
@@ -342,7 +351,9 @@ Public Class LabelPrint
       Dim labelFont As New Font("Arial", 8, FontStyle.Bold, GraphicsUnit.Pixel)
       g.TextRenderingHint = TextRenderingHint.ClearTypeGridFit
       g.DrawString(String.Concat("MELTELIO® ", IIf(_stock("Laser"), "Laser Labels", "Inkjet Labels").ToString(), " Model No. ", _stock("ModelNo").ToString()), labelFont, Brushes.Black, 35, 0)
+      labelFont.Dispose()
     End If
+    labelPen.Dispose()
   End Sub
 
 #End Region
@@ -494,7 +505,8 @@ Public Class LabelPrint
       g.DrawImage(pageImage, 0, CInt(CDbl(labelNum * nupVert.Value) * 2))
       pageImage.Dispose()
       GC.Collect()
-      If _stock("MultipleLabel") Then
+      ' As in the preview, extra labels are drawn only when there is one multi image per label image.
+      If _stock("MultipleLabel") AndAlso _multiLabelImages.Count = _labelImages.Count Then
         Dim bmpMulti As New Bitmap(_multiLabelImages(vImageIndex))
         bmpMulti.SetResolution(resolution, resolution)
         If (labelNum Mod 2) = 0 Then
@@ -508,9 +520,11 @@ Public Class LabelPrint
 
       ' The watermark is drawn after the label images, so the text lies over them.
       If CInt(_contactInfo("SecurityLevel")) = 0 Then
-        g.DrawString("SAMPLE", _
-               New Font("Arial", 60), Brushes.Pink, _
-                0, CInt(CDbl(labelNum * nupVert.Value) * 2))
+        Using sampleFont As New Font("Arial", 60)
+          g.DrawString("SAMPLE", _
+                 sampleFont, Brushes.Pink, _
+                  0, CInt(CDbl(labelNum * nupVert.Value) * 2))
+        End Using
       End If
 
       labelNum += 1
@@ -532,16 +546,18 @@ Public Class LabelPrint
         ' Each Print call emits one page, because HasMorePages is never set.
         _document.Print()
 
+        g.Dispose()
         page.Dispose()
         _activeSheet.Dispose()
         GC.Collect()
 
         done = True
 
+        ' Every sheet has the first sheet's size, its 50 pixel allowance included.
         If _stock("MultipleLabel") Then
-          page = New Bitmap(_labelWidth, CInt(CDbl(nupVert.Value) * 2 * (CInt(lblCount.Text) + 2)))
+          page = New Bitmap(_labelWidth, CInt(CDbl(nupVert.Value) * 2 * (CInt(lblCount.Text) + 2)) + 50)
         Else
-          page = New Bitmap(_labelWidth, CInt(CDbl(nupVert.Value) * 2 * CInt(lblCount.Text)))
+          page = New Bitmap(_labelWidth, CInt(CDbl(nupVert.Value) * 2 * CInt(lblCount.Text)) + 50)
         End If
 
         page.SetResolution(resolution, resolution)
@@ -564,6 +580,9 @@ Public Class LabelPrint
       page.Dispose()
       _activeSheet.Dispose()
 
+    Else
+      ' The fresh page made after the last full sheet is not printed.
+      page.Dispose()
     End If
 
     GC.Collect()
@@ -597,6 +616,7 @@ Public Class LabelPrint
       e.Graphics.DrawLine(td,
                          0, y, panPrintArea.Width, y)
     Next y
+    td.Dispose()
 
   End Sub
 

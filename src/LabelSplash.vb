@@ -209,6 +209,11 @@ Public Class LabelSplash
         panLabels.Height = Me.Height
         ' Hidden while rebuilt so the old thumbnails vanish at once and new ones appear together.
         panLabels.Visible = False
+        ' The old thumbnails, captions and text boxes are disposed, with the thumbnails' bitmaps.
+        For Each old As Control In panLabels.Controls.Cast(Of Control).ToArray
+            If TypeOf old Is PictureBox AndAlso CType(old, PictureBox).Image IsNot Nothing Then CType(old, PictureBox).Image.Dispose()
+            old.Dispose()
+        Next
         panLabels.Controls.Clear()
         Dim ttLabel As New ToolTip()
         ttLabel.AutoPopDelay = 3000
@@ -232,9 +237,9 @@ Public Class LabelSplash
         ProgressBar1.Value = 0
         ProgressBar1.Visible = True
 
-        Try
-            'Step through the data returned from the service
-            For Each dr As DataRow In dt.Rows
+        'Step through the data returned from the service
+        For Each dr As DataRow In dt.Rows
+            Try
                 ProgressBar1.Value += 1
                 ' The progress bar repaints here, but other clicks are processed too, so handlers
                 ' can run before the loop ends.
@@ -255,7 +260,10 @@ Public Class LabelSplash
 
                 Dim bmp As Bitmap
                 Try
-                    bmp = New Bitmap(strName)
+                    ' A copy is taken, so the cached file is not held open.
+                    Using cached As New Bitmap(strName)
+                        bmp = New Bitmap(cached)
+                    End Using
                     ' The cached bitmap is rotated before cropping, so the crop below works on the
                     ' rotated image.
                     bmp.RotateFlip(RotateFlipType.Rotate270FlipNone)
@@ -330,8 +338,7 @@ Public Class LabelSplash
                 tBox.Name = "txt" & dr("designID")
                 tBox.Tag = dr("DesignID")
                 tBox.Font = New Font("Helvetica", 10, FontStyle.Regular, GraphicsUnit.Point)
-                ' The placeholder is ordinary text, so leaving the box without editing saves it as
-                ' the description when SecurityLevel is above 0.
+                ' The placeholder is ordinary text; SaveDesignDescription does not save it.
                 tBox.Text = IIf(dr("Description").ToString = "", "Enter your label description here", dr("Description"))
                 ' MaxLength limits typing only. A longer description loaded from the data is shown
                 ' in full.
@@ -357,11 +364,12 @@ Public Class LabelSplash
                     SetDesignFocus(pic, Nothing)
                 End If
                 xPos += 1
-            Next
-        Catch ex As Exception
-            'This could fall over for a variety of reasons
-            'Need to have a soft landing here
-        End Try
+            Catch ex As Exception
+                'This could fall over for a variety of reasons
+                'Need to have a soft landing here: the design is named and the next one loaded
+                MsgBox("Error loading label " & dr("designName").ToString & ". " & ex.Message, MsgBoxStyle.Critical, "Error")
+            End Try
+        Next
         ProgressBar1.Visible = False
         panLabels.Visible = True
         Me.Cursor = Cursors.Default
@@ -369,7 +377,7 @@ Public Class LabelSplash
 
     Public Sub SaveDesignDescription(ByVal sender As TextBox, ByVal e As EventArgs)
         'Save the design description
-        If _contactInfo("SecurityLevel") > 0 Then
+        If _contactInfo("SecurityLevel") > 0 And sender.Text <> "Enter your label description here" Then
             _service.SaveDesignDescription(CInt(sender.Tag), sender.Text)
         End If
     End Sub
@@ -512,6 +520,7 @@ Public Class LabelSplash
         ' On failure no file is written, and LoadCachedLabels then skips this design.
         If d.LabelWorkSpace1.PrintSizeLabelBitmap Is Nothing Then
             MsgBox("Unable to create cached label " & _localDataPath & designID & ".splash.bmp")
+            d.Dispose()
             Exit Sub
         End If
         d.LabelWorkSpace1.PrintSizeLabelBitmap.Save(_localDataPath & designID & ".splash.bmp")
@@ -536,12 +545,13 @@ Public Class LabelSplash
     Private Sub ResetToFactorySettingsToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ResetToFactorySettingsToolStripMenuItem.Click
         'Purpose: Clear the label cache and saved settings
         If MessageBox.Show("Are you want to clear the label cache, delete your grid data, reset your printer and palette settings for all your labels?", "Reset Factory Settings", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = DialogResult.Yes Then
-            ' DeleteSubKey throws if the key is missing or still has subkeys. The registry goes
-            ' first, so a failure here leaves the data folder untouched.
-            My.Computer.Registry.CurrentUser.DeleteSubKey("Software\TAB Products\MELTELIONextGen")
+            ' A key or folder that is already gone, as after an earlier reset, is passed over.
+            ' DeleteSubKey still throws if the key has subkeys; the registry goes first, so a
+            ' failure there leaves the data folder untouched.
+            My.Computer.Registry.CurrentUser.DeleteSubKey("Software\TAB Products\MELTELIONextGen", False)
             ' This deletes the whole folder, including design .dat files and cached thumbnails.
             ' The thumbnails are redrawn on the next load.
-            IO.Directory.Delete(_localDataPath, True)
+            If IO.Directory.Exists(_localDataPath) Then IO.Directory.Delete(_localDataPath, True)
             MessageBox.Show("Factory settings reset.", "Reset Factory Settings", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
     End Sub

@@ -126,7 +126,8 @@ Public Class LabelWorkSpace
         ' This is reset before every render of all elements.
         Common._dictionaryShift = 0
 
-        ' Open new dimensions for the bitmap
+        ' Open new dimensions for the bitmap; the previous one is released first.
+        If _printSizeLabelBitMap IsNot Nothing Then _printSizeLabelBitMap.Dispose()
         _printSizeLabelBitMap = New Bitmap(5000, 1000)
 
         ' draw with inches
@@ -345,9 +346,8 @@ Public Class LabelWorkSpace
 
                 If el.Spec("ExtendSide1") Is DBNull.Value Then
 
-                    ' This returns from the whole method, so later elements get no extension lines
-                    ' either.
-                    Exit Sub
+                    ' This ends the whole loop, so later elements get no extension lines either.
+                    Exit For
 
                 End If
 
@@ -373,6 +373,7 @@ Public Class LabelWorkSpace
                     g.DrawLine(p, left + width + (fudge * 2), top - fudge, left + width + (fudge * 2) + e1, top - fudge)
                     g.DrawLine(p, left + width + (fudge * 2), top + height + fudge, left + width + (fudge * 2) + e1, top + height + fudge)
                 End If
+                p.Dispose()
 
             End If
 
@@ -388,6 +389,7 @@ Public Class LabelWorkSpace
 
         ' Scaling by 0.2 turns the 5000x1000 print bitmap into a 1000x200 preview, so one spec
         ' unit is 0.4 preview pixels.
+        If _designSizeLabelBitMap IsNot Nothing Then _designSizeLabelBitMap.Dispose()
         _designSizeLabelBitMap = New Bitmap(CInt(bitmap.Width * 0.2), CInt(bitmap.Height * 0.2))
         Dim g As Graphics = Graphics.FromImage(_designSizeLabelBitMap)
         g.DrawImage(_printSizeLabelBitMap, 0, 0, _designSizeLabelBitMap.Width, _designSizeLabelBitMap.Height)
@@ -544,8 +546,9 @@ Public Class LabelWorkSpace
         Dim newRow As DataRow = _elementTable.NewRow()
 
 
-        ' On an empty table, Compute returns DBNull and Convert.ToInt32 throws.
-        Dim smallestID As Integer = Convert.ToInt32(_elementTable.Compute("min(ElementID)", String.Empty))
+        ' On an empty table, Compute returns DBNull, which counts as no stored ID.
+        Dim minID As Object = _elementTable.Compute("min(ElementID)", String.Empty)
+        Dim smallestID As Integer = If(IsDBNull(minID), 0, Convert.ToInt32(minID))
         ' Client-added rows get negative IDs that stay unique. For example, IDs {5, 8} give -1,
         ' and IDs {-3, -1, 4} give -4.
         If smallestID > -1 Then

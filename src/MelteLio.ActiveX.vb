@@ -18,7 +18,7 @@ End Interface
 <ComVisible(True), Flags()> _
 Public Enum IObjectSafetyReturnValues As Integer
     Ok = &H0
-    NoInterface = &H80004004
+    NoInterface = &H80004002
     Fail = &H80004005
 End Enum
 

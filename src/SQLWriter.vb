@@ -145,12 +145,14 @@ Public Class SQLWriter
             End Select
             Select Case _padding
                 Case Padding.Left
-                    ' Prepends PaddingLength copies of PaddingChar to the field.
+                    ' Prepends PaddingLength copies of PaddingChar to the field and keeps the
+                    ' rightmost PaddingLength characters.
                     sqlText = String.Format("REPLICATE('{0}',{1})+", _paddingChar, _paddingLength) & sqlText
-                    sqlText = String.Format("LTRIM({0},{1})", sqlText, _paddingLength)
+                    sqlText = String.Format("RIGHT({0},{1})", sqlText, _paddingLength)
                 Case Padding.Right
+                    ' Appends the copies and keeps the leftmost PaddingLength characters.
                     sqlText = String.Format(sqlText & "+REPLICATE('{0}',{1})", _paddingChar, _paddingLength)
-                    sqlText = String.Format("RTRIM({0},{1})", sqlText, _paddingLength)
+                    sqlText = String.Format("LEFT({0},{1})", sqlText, _paddingLength)
             End Select
             Return SetParsing(sqlText)
         End Get

@@ -7,8 +7,8 @@ Public Class SheetSelector
     Public Data As DataTable
     Private _cn As OleDbConnection
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
-        ' Data is replaced on every OK, so after a failed Fill the caller gets whatever rows Fill
-        ' left, possibly none.
+        ' Data is replaced on every OK. After a failed Fill the error is shown and the dialog stays
+        ' open, so another sheet can be chosen or the dialog cancelled.
         Data = New DataTable
         ' Sheet names come back as table names such as Sheet1$, so they are bracketed here.
         Dim da As New OleDbDataAdapter("select * from [" & lstWorksheets.SelectedValue & "]", _cn)
@@ -16,6 +16,7 @@ Public Class SheetSelector
             da.Fill(Data)
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Error Loading from datasource", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
         End Try
 
         DialogResult = System.Windows.Forms.DialogResult.OK

@@ -278,12 +278,12 @@ Public Class ConversionElement
                 Case Else
                     ' Other shapes read Width and Height as right and bottom coordinates. Top 10,
                     ' Left 20, Width 120 and Height 60 give width 100 and height 50. When Width is
-                    ' below Left, Left - Width and Width are written instead. A Height below Top
-                    ' gives a negative height.
+                    ' below Left, the edges swap: Width is written as the left and Left - Width as
+                    ' the width. A Height below Top gives a negative height.
                     str.Append(Me.Top).Append(",")
                     If (Me.Width - Me.Left) < 0 Then
-                        str.Append(Me.Left - Me.Width).Append(",")
                         str.Append(Me.Width).Append(",")
+                        str.Append(Me.Left - Me.Width).Append(",")
                     Else
                         str.Append(Me.Left).Append(",")
                         str.Append(Me.Width - Me.Left).Append(",")

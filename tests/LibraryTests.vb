@@ -4,8 +4,8 @@ Module LibraryTests
         Equal("SUBSTRING([3], 1, 3) + '-' + SUBSTRING([3], 4, 2) + '-' + SUBSTRING([3], 6,4)", New SQLWriter With {.FieldNum = 3, .Social = True, .Casing = CasingEnum.Upper}.SQL, "social wins")
         Equal("SUBSTRING(CONVERT(datetime,[0], 103),2,4)", New SQLWriter With {.DateFormat = "DD-MM-YYYY", .ParseStartingPoint = 2, .ParseLength = 4}.SQL, "date, then parsing")
         Equal("[0]", New SQLWriter With {.DateFormat = "yyyy.mm.dd", .Casing = CasingEnum.Lower}.SQL, "unknown date format")
-        Equal("LTRIM(REPLICATE('0',5)+UPPER([1]),5)", New SQLWriter With {.FieldNum = 1, .Casing = CasingEnum.Upper, .Padding = Padding.Left, .PaddingChar = "0"c, .PaddingLength = 5}.SQL, "casing and left padding")
-        Equal("RTRIM(LOWER([2])+REPLICATE(' ',3),3)", New SQLWriter With {.FieldNum = 2, .Casing = CasingEnum.Lower, .Padding = Padding.Right, .PaddingChar = " "c, .PaddingLength = 3}.SQL, "right padding")
+        Equal("RIGHT(REPLICATE('0',5)+UPPER([1]),5)", New SQLWriter With {.FieldNum = 1, .Casing = CasingEnum.Upper, .Padding = Padding.Left, .PaddingChar = "0"c, .PaddingLength = 5}.SQL, "casing and left padding")
+        Equal("LEFT(LOWER([2])+REPLICATE(' ',3),3)", New SQLWriter With {.FieldNum = 2, .Casing = CasingEnum.Lower, .Padding = Padding.Right, .PaddingChar = " "c, .PaddingLength = 3}.SQL, "right padding")
     End Sub
 
     Public Sub InsertStatementSizesEscapesAndLeavesOutAMissingBitmap()
@@ -15,7 +15,8 @@ Module LibraryTests
         Check(sql.StartsWith("INSERT INTO [Element] ([DesignID],") AndAlso sql.Contains("[CodedRectFlags]) VALUES (7,15,0,'text',0,0,0,48,0,"), sql)
         Check(sql.Contains(",'arial',0,500,-1,0,0,0,") AndAlso sql.Contains(",'AB''C',") AndAlso sql.Contains(",'Don''t',"), sql)
         Dim line As New ConversionElement(7) With {.ElementType = "line", .Left = 300, .Top = 20, .Width = 100, .Height = 80, .BitmapPath = "missing.bmp", .StripeHeight = 7, .StripeLength = 33}
-        Check(line.InsertStatement.Contains("'line',0,20,200,100,60,"), line.InsertStatement)
+        ' Drawn right to left: the end point is the left edge.
+        Check(line.InsertStatement.Contains("'line',0,20,100,200,60,"), line.InsertStatement)
         Check(line.InsertStatement.Contains("[StripeFlag],[StripeHeight],[StripeLength],") AndAlso line.InsertStatement.Contains(",0,7,33,255,255,255,"), "stripe height and length in their columns")
         Check(Not line.InsertStatement.Contains("@Picture"), "no bitmap column without the file")
     End Sub

@@ -18,20 +18,30 @@ Module PrintTests
         Equal("7", print.lblCount.Text, "labels per sheet of 6321-00-CLCOM")
         Dim sheets As New Sheets
         print._document.PrintController = sheets
+        Dim heights As New List(Of Integer)
+        AddHandler print._document.PrintPage, Sub() heights.Add(CType(GetType(LabelPrint).GetField("_activeSheet", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(print), Bitmap).Height)
         print.PrintPages()
         Equal(2, sheets.Pages.Count, "sheets for 9 labels")
+        Equal(heights(0), heights(1), "height of the second sheet")
         ' In hundredths of an inch the outline of slot n is at 76, 52 + 109 n, 965 wide and 102 high.
         Dim slot = Function(x As Integer, y As Integer) Enumerable.Range(0, 7).Where(Function(n) New Rectangle(72, 48 + 109 * n, 973, 110).Contains(x, y)).DefaultIfEmpty(-1).First
         Dim ink = (From x In Enumerable.Range(0, 550), y In Enumerable.Range(0, 425) Let c = sheets.Pages(0).GetPixel(x * 2, y * 2)
                    Where c.A > 0 AndAlso CInt(c.R) + c.G + c.B < 600 Select slot(x * 2, y * 2)).ToList
         Check(ink.Contains(0) AndAlso ink.Contains(6), "labels in the first and the last slot")
         Check(Not ink.Contains(-1), "nothing printed outside the label outlines")
+        ' Multi-label stock chosen here, for rows that were laid out without extra labels.
+        print.cmbStock.Text = "6380-00-CLCOM"
+        Answer("Yes")
+        print.butLoadSettings.PerformClick()
         print._document.PrintController = New StandardPrintController
         Answer("OK", "Yes")
         print.Print()
         Equal(9, CInt(Common._printTotals.Rows(0)("Prints")), "printed labels logged against the credits")
         crumbs.butCrumb2.PerformClick()
         Check(print.IsDisposed, "back to step 2 closes the print step")
+        crumbs.Controls.OfType(Of Design).Single.chkPrintAll.Checked = True
+        crumbs.butCrumb3.PerformClick()
+        Equal("4", crumbs.Controls.OfType(Of LabelPrint).Single.lblCount.Text, "the stock chosen, for a design outside a set")
     End Sub
 
     Public Sub MultipleLabelSheetsKeepTheOpenedDesign()

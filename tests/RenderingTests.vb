@@ -11,11 +11,19 @@ Module RenderingTests
     End Function
 
     Public Sub LabelRendersColourCodesAndCode128FromTheRow()
-        Dim label As Bitmap = DesignTests.OpenChart().LabelWorkSpace1.PrintSizeLabelBitmap
+        Dim design As Design = DesignTests.OpenChart()
+        Dim label As Bitmap = design.LabelWorkSpace1.PrintSizeLabelBitmap
         ' "S" is a Letter colour of the TAB palette; the box starts at Left 20 (40 px).
         Dim s As DataRow = Common._colorMap.Select("ColorType='Letter' AND MatchString='S'")(0)
         Equal(Color.FromArgb(255, s("BackColorR"), s("BackColorG"), s("BackColorB")).ToArgb, label.GetPixel(80, 300).ToArgb, "colour of the first letter")
         Equal("00012345", Decode(label.Clone(New Rectangle(2900, 250, 700, 200), label.PixelFormat)), "Code 128 of the chart number")
+        ' A signed number takes the Code 39 check character of its characters.
+        design.DataGridView1.Rows(0).Cells("Chart No").Value = "-5"
+        Dim released As Boolean
+        Try : released = label.Width < 0 : Catch ex As ArgumentException : released = True : End Try
+        Check(released, "the label it replaced is released")
+        label = design.LabelWorkSpace1.PrintSizeLabelBitmap
+        Equal("-5", Decode(label.Clone(New Rectangle(2900, 250, 700, 200), label.PixelFormat)), "Code 128 beside the Code 39")
     End Sub
 
     Public Sub ConstantTextLongOutlineTextAndTranslatedMonthsRender()
@@ -65,5 +73,7 @@ Module RenderingTests
         Equal(-1, workspace.AddTableElement("box"), "added to the open design only")
         workspace.RemoveTableElement(-1)
         Equal(count, workspace.ElementTable.Rows.Count, "removed from the open design")
+        workspace.ElementTable.Rows.Clear()
+        Equal(-1, workspace.AddTableElement("box"), "the first element of an empty design")
     End Sub
 End Module

@@ -26,6 +26,9 @@ Module ToolsTests
         SplashOf(crumbs).ResetToFactorySettingsToolStripMenuItem.PerformClick()
         Check(Not Directory.Exists(Common._localDataPath), "data folder deleted")
         Equal("none", Common.ReadSetting("Stock1", "none"), "settings deleted")
+        Answer("Yes", "OK")
+        SplashOf(crumbs).ResetToFactorySettingsToolStripMenuItem.PerformClick()
+        Equal("Factory settings reset.", Seen.Last, "a second reset")
         DesignTests.Open(crumbs, 1)
         Equal("Palette: Published Shared Design Specific", Common.ReadSetting("PaletteName1", ""), "the published palette, written to a new data folder")
     End Sub

@@ -147,8 +147,7 @@ Public Class Crumbs
 
             'FORCES CUSTOMERS TO COME UP
             If _contactInfo("SecurityLevel") >= 3 Then
-                Dim customerTable As DataTable = _service.GetCustomers()
-                My.Forms.Customers.j = customerTable
+                My.Forms.Customers.CustomerTable = _service.GetCustomers()
                 My.Forms.Customers.ShowDialog()
                 _customerID = My.Forms.Customers.SelectedCustomerID
             Else

@@ -1,13 +1,14 @@
 ''' <summary>
-''' Staff pick the customer account to work with: the rows of j (CustomerID, AccountNo,
-''' CompanyName) are listed and OK keeps the chosen CustomerID; the dialog closes no other way.
+''' Staff pick the customer account to work with: the rows of CustomerTable (CustomerID,
+''' AccountNo, CompanyName) are listed and OK keeps the chosen CustomerID; the dialog closes no
+''' other way.
 ''' </summary>
 Public Class Customers
-    Public j As DataTable
+    Public CustomerTable As DataTable
     Public SelectedCustomerID As Integer
 
     Private Sub Customers_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        DataGridView1.DataSource = j
+        DataGridView1.DataSource = CustomerTable
     End Sub
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click

@@ -50,14 +50,12 @@ Module Common
 
         binding.Security.Transport.ProxyCredentialType = HttpProxyCredentialType.Windows
 
-        Dim b As Boolean
         Try
             binding.UseDefaultWebProxy = False
             _service = New ServiceReference1.Service1Client(binding, endpoint)
             ' If the service answers but reports unavailable without throwing, the proxy route is
             ' not tried and Nothing is returned.
-            b = _service.ServiceAvailable
-            If b Then
+            If _service.ServiceAvailable Then
                 Return _service
             End If
         Catch ex As Exception
@@ -66,8 +64,7 @@ Module Common
                 binding.ProxyAddress = Nothing
                 binding.BypassProxyOnLocal = False
                 _service = New ServiceReference1.Service1Client(binding, endpoint)
-                b = _service.ServiceAvailable
-                If b Then
+                If _service.ServiceAvailable Then
                     Return _service
                 End If
             Catch ex2 As Exception
@@ -137,12 +134,11 @@ Module Common
         Else
             fontsize = spec("Height") * 2
         End If
-        ' Weights above 500 render bold; the added 2 and 4 are FontStyle's Italic and Underline
-        ' flags.
+        ' Weights above 500 render bold.
         If spec("fontWeight") > 500 Then
-            Return New System.Drawing.Font(spec("fontName").ToString, fontsize, FontStyle.Bold + IIf(spec("FontItalic"), 2, 0) + IIf(spec("FontUnderline"), 4, 0), GraphicsUnit.Pixel)
+            Return New System.Drawing.Font(spec("fontName").ToString, fontsize, FontStyle.Bold + IIf(spec("FontItalic"), FontStyle.Italic, 0) + IIf(spec("FontUnderline"), FontStyle.Underline, 0), GraphicsUnit.Pixel)
         Else
-            Return New System.Drawing.Font(spec("fontName").ToString, fontsize, FontStyle.Regular + IIf(spec("FontItalic"), 2, 0) + IIf(spec("FontUnderline"), 4, 0), GraphicsUnit.Pixel)
+            Return New System.Drawing.Font(spec("fontName").ToString, fontsize, FontStyle.Regular + IIf(spec("FontItalic"), FontStyle.Italic, 0) + IIf(spec("FontUnderline"), FontStyle.Underline, 0), GraphicsUnit.Pixel)
         End If
 
     End Function

@@ -283,7 +283,7 @@ Public Class LabelSplash
                     Dim rc As New Rectangle(0, bmp.Height - labelHeightPixels - 30, bmp.Width, labelHeightPixels + 30)
                     bmp = bmp.Clone(rc, bmp.PixelFormat)
                     'scale the bitmap to fit based on the saved label size
-                    scaleBMP = New Bitmap(CInt(bmp.Width * 0.1), CInt(bmp.Height * 0.1))
+                    scaleBMP = New Bitmap(CInt(bmp.Width * SPLASH_RATIO), CInt(bmp.Height * SPLASH_RATIO))
                     Dim g As Graphics = Graphics.FromImage(scaleBMP)
                     ' White fill so any transparent areas of the source show white.
                     g.Clear(Color.White)
@@ -421,13 +421,13 @@ Public Class LabelSplash
                 Windows.Forms.MessageBox.Show("Designs can only be imported by designers and technical support representatives.", "Convert MELTELIO 7 Designs", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Else
                 Me.Cursor = Cursors.WaitCursor
-                Dim _tqDefLib As New Convert2()
+                Dim converter As New Convert2()
                 ' Only a .mul extension (any case) uses ConvertMul. Every other file goes to
                 ' Convert.
                 If IO.Path.GetExtension(ofd.FileName).ToLower = ".mul" Then
-                    _tqDefLib.ConvertMul(_customerID, ofd.FileName)
+                    converter.ConvertMul(_customerID, ofd.FileName)
                 Else
-                    _tqDefLib.Convert(_customerID, ofd.FileName)
+                    converter.Convert(_customerID, ofd.FileName)
                 End If
                 Me.Cursor = Cursors.Arrow
                 LoadSplash()

@@ -108,7 +108,7 @@ Public Class Business
                             Dim quote As Boolean = False
                             Dim row As String = line
                             For Each c As Char In row
-                                If c = Chr(34) Then
+                                If c = ControlChars.Quote Then
                                     If quote = True Then
                                         quote = False
                                     Else
@@ -127,7 +127,7 @@ Public Class Business
                             Next c
                             row = Replace(row, ",", "~")
                             row = Replace(row, Chr(255), ",")
-                            row = Replace(row, Chr(34), "")
+                            row = Replace(row, ControlChars.Quote, "")
                             If Not row Is Nothing Then
                                 data.Add(row.Split("~"))
                             End If
@@ -138,9 +138,9 @@ Public Class Business
                     For Each line As String In contents
                         ' Tabs and pipes both count as separators. Quotes are removed without
                         ' tracking, so a separator inside quotes still splits the field.
-                        line = Replace(line, Chr(9), "~")
+                        line = Replace(line, vbTab, "~")
                         line = Replace(line, "|", "~")
-                        line = Replace(line, Chr(34), "")
+                        line = Replace(line, ControlChars.Quote, "")
                         If Not line Is Nothing Then
                             data.Add(line.Split("~"))
                         End If

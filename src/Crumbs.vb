@@ -154,7 +154,7 @@ Public Class Crumbs
                 _customerID = value / _contactID
             End If
             _customerInfo = _service.GetCustomer(_customerID).Rows(0)
-            SetupEnviroment()
+            SetupEnvironment()
             lblInfoOne.Text = "Welcome " & _contactInfo("FullName") & "!"
             lblInfoTwo.Text = "Account: " & _customerInfo("AccountNo") & " - " & _customerInfo("CompanyName")
         End Set
@@ -199,7 +199,7 @@ Public Class Crumbs
     End Sub
 
     Private WithEvents _splash As LabelSplash
-    Private Sub SetupEnviroment()
+    Private Sub SetupEnvironment()
         Cursor = Cursors.WaitCursor
         _splash = New LabelSplash
         _splash.Location = New Point(0, 53)

@@ -352,7 +352,7 @@ Public Class Design
                     col.FlatStyle = FlatStyle.Flat
                     Dim list() As String
                     ' Lookup choices are stored as one string with CRLF between items.
-                    list = Split(row("Data"), Chr(13) & Chr(10))  'vbCrLf
+                    list = Split(row("Data"), vbCrLf)
                     ' Items, not a bound DataSource: Mono's bound list opens on the item last
                     ' picked in any row instead of the cell's own value.
                     col.Items.AddRange(list)
@@ -583,7 +583,7 @@ Public Class Design
         Else
 
             If _lastRow <> DataGridView1.CurrentCell.RowIndex Then
-                ' we just chaged row
+                ' we just changed row
                 _lastRow = DataGridView1.CurrentCell.RowIndex
                 ' On a row change ChangedColIndex is reset to -1. While editing, CellValueChanged
                 ' sets it to the edited column instead.
@@ -604,14 +604,14 @@ Public Class Design
 
         _labelImages = New List(Of String)
         _multiLabelImages = New List(Of String)
-        Dim mulitPanel As LabelWorkSpace
+        Dim multiPanel As LabelWorkSpace
 
         ' A second workspace, loaded with the sibling design, is only created for stock that
         ' prints multiple labels.
         If CType(_stock.Item("Multiplelabel"), Boolean) Then
-            mulitPanel = New LabelWorkSpace
-            mulitPanel.Name = "multi"
-            mulitPanel.LoadDesign(_service.GetMulSiblingDesignID(_designID))
+            multiPanel = New LabelWorkSpace
+            multiPanel.Name = "multi"
+            multiPanel.LoadDesign(_service.GetMulSiblingDesignID(_designID))
             ' LoadDesign makes the sibling the open design; the design opened stays so.
             Common._designID = _designID
         End If
@@ -629,19 +629,19 @@ Public Class Design
 
                 ' A design that is not part of a set, such as one given multi-label stock in the
                 ' print step, has no sibling and so no extra labels.
-                If CType(_stock.Item("Multiplelabel"), Boolean) AndAlso mulitPanel.ElementTable IsNot Nothing Then
+                If CType(_stock.Item("Multiplelabel"), Boolean) AndAlso multiPanel.ElementTable IsNot Nothing Then
 
-                    mulitPanel.LabelData(row.Index, DataGridView1.Rows(row.Index))
+                    multiPanel.LabelData(row.Index, DataGridView1.Rows(row.Index))
                     Dim labelImagePath2 As String = _localDataPath & "MELTELIOMULTI" & "-" & row.Index & ".BMP"
-                    mulitPanel.PrintSizeLabelBitmap.Save(labelImagePath2)
+                    multiPanel.PrintSizeLabelBitmap.Save(labelImagePath2)
                     _multiLabelImages.Add(labelImagePath2)
 
                 End If
             End If
         Next
 
-        If mulitPanel IsNot Nothing Then mulitPanel.Dispose()
-        mulitPanel = Nothing
+        If multiPanel IsNot Nothing Then multiPanel.Dispose()
+        multiPanel = Nothing
 
         Me.Cursor = Cursors.Arrow
 
@@ -666,7 +666,6 @@ Public Class Design
             _storePath = ""
             _storeType = "Local"
             DataGridView1.Rows.Clear()
-            _storeType = "Local"
             ' The emptied grid is marked changed, so leaving the control saves the empty data over
             ' the stored rows.
             _dataChanged = True
@@ -696,7 +695,6 @@ Public Class Design
                         ' branch.
                         _storeType = "File"
                         LoadData(False)
-                        _storeType = "File"
                         _dataChanged = False
 
                         DataGridView1.ReadOnly = True
@@ -758,11 +756,6 @@ Public Class Design
     Private Sub DataGridView1_DataError(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles DataGridView1.DataError
         ' A DataError handler, even an empty one, stops the grid from showing its default error
         ' dialog for bad cell values.
-        Try
-        Catch ex As Exception
-
-        End Try
-
     End Sub
     Private Sub DataGridView1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles DataGridView1.Paint
 
@@ -819,8 +812,8 @@ Public Class Design
     Private Sub txtSearch_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtSearch.KeyPress
 
         ' The Enter key runs the search.
-        If Asc(e.KeyChar) = 13 Then
-            e.KeyChar = Chr(0)
+        If e.KeyChar = ControlChars.Cr Then
+            e.KeyChar = ControlChars.NullChar
             Search()
         End If
 
@@ -933,10 +926,10 @@ Public Class Design
             e.Graphics.DrawImage(My.Resources.Print, New Point(e.RowBounds.X + 20, e.RowBounds.Y + 5))
         End If
 
-        Using _b As New System.Drawing.SolidBrush(DataGridView1.RowHeadersDefaultCellStyle.ForeColor)
+        Using brush As New System.Drawing.SolidBrush(DataGridView1.RowHeadersDefaultCellStyle.ForeColor)
             ' The row number is 1-based and drawn after the print icon. Both fit inside the
             ' 75-pixel header width set in Load.
-            e.Graphics.DrawString((e.RowIndex + 1), DataGridView1.DefaultCellStyle.Font, _b, e.RowBounds.Location.X + 40, e.RowBounds.Location.Y + 4)
+            e.Graphics.DrawString((e.RowIndex + 1), DataGridView1.DefaultCellStyle.Font, brush, e.RowBounds.Location.X + 40, e.RowBounds.Location.Y + 4)
 
         End Using
 
@@ -955,12 +948,12 @@ Public Class Design
     Private Sub HandleKeyStrokes(ByVal sender As Object, ByVal e As KeyPressEventArgs)
 
         ' Backspace always passes through, so filtered columns can still be corrected.
-        If e.KeyChar = Chr(8) Then Exit Sub
+        If e.KeyChar = ControlChars.Back Then Exit Sub
 
         Select Case CInt(DataGridView1.Columns(DataGridView1.CurrentCell.ColumnIndex).Tag)
             Case TypeOfField.NumericOnly
-                ' A key that is not a digit is replaced with Chr(0).
-                If Not IsNumeric(e.KeyChar) Then e.KeyChar = Chr(0)
+                ' A key that is not a digit is replaced with a null character.
+                If Not IsNumeric(e.KeyChar) Then e.KeyChar = ControlChars.NullChar
             Case TypeOfField.UpperCase
                 e.KeyChar = UCase(e.KeyChar)
             Case TypeOfField.LowerCase

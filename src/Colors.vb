@@ -69,8 +69,7 @@ Public Class Colors
                 item.nupBlue.Value = row("BackColorB")
                 item.nupStripes.Value = row("Stripes")
 
-                If colorType = "Direct" _
-                    Then
+                If colorType = "Direct" Then
                     item.lblMatchKey.Text = CStr(row("IndexValue") - 1)
                 Else
                     item.lblMatchKey.Text = CType(row("MatchString"), String)
@@ -142,7 +141,6 @@ Public Class Colors
             WriteSetting("Brand" & _designID.ToString, cmbColorPalette.SelectedItem("Brand"))
             WriteSetting("Printer" & _designID.ToString, cmbColorPalette.SelectedItem("Printer"))
 
-            _colorMap = New DataTable
             _colorMap = _service.GetColorMap(cmbColorPalette.SelectedItem("Brand"), cmbColorPalette.SelectedItem("Printer"))
 
             '* Save color map to local file system

@@ -87,7 +87,6 @@ Public Class Drawing
       Exit Sub 'bitmap not present
     End If
 
-    Dim ic As New ImageConverter
     Dim buf As Byte() = _element.Spec("Bitmap")
     ' Copying into a new Bitmap detaches the result from the stream, which GDI+ otherwise needs
     ' open for the image's lifetime. Bytes that are not an image make FromStream throw.
@@ -148,8 +147,6 @@ Public Class Drawing
         _elementGraphics.FillRectangle(Brushes.White, stripeRectangle)
         _elementGraphics.DrawRectangle(Pens.Black, stripeRectangle)
       Case 2   ' double
-        Dim penTB As New Pen(Color.Black, 6)
-
         startPoint = New Point(_element.Spec("Width") * 2 * 0.2 - _
                                stripeWidth / 2 + stripeLength / 2, _
                                stripeLength)
@@ -294,8 +291,6 @@ Public Class Drawing
         _elementGraphics.FillRectangle(Brushes.White, stripeRectangle)
         _elementGraphics.DrawRectangle(Pens.Black, stripeRectangle)
       Case 2   ' double
-        Dim penTS As New Pen(Color.Black, 6)
-
         startPoint = New Point(_element.Spec("Width") * 2 * 0.35 - _
                                stripeWidth / 2 + stripeLength / 2, _
                                stripeLength)
@@ -331,7 +326,6 @@ Public Class Drawing
         _elementGraphics.FillRectangle(Brushes.White, stripeRectangle)
         _elementGraphics.DrawRectangle(Pens.Black, stripeRectangle)
       Case 2
-        Dim cornerBoxPen As New Pen(Color.Black, 6)
         startPoint = New Point(20, stripeWidth - 1)
         Dim stripeSize As New Size(stripeLength + 2, _element.Spec("Height") * 2 + 1)
         Dim stripeRectangle As New Rectangle(startPoint, stripeSize)
@@ -376,23 +370,20 @@ Public Class Drawing
       ' 50 pixel corner size. The -2/+3 offsets make each rectangle reach a few pixels into the
       ' corner circles. For example, Width 150, Height 60 and BorderWidth 2 give inner (52, 4,
       ' 203, 120) and outer (4, 52, 300, 23).
-      Dim el As element = Me._element
       Dim cornerSize As Single = 50
       RoundCorner(1)
       RoundCorner(2)
       RoundCorner(3)
       RoundCorner(4)
-      Dim innerRectangle As New Rectangle(cornerSize - 2 + el.Spec("BorderWidth") * 2, 0 + el.Spec("BorderWidth") * 2, _
-                                  el.Spec("Width") * 2 - cornerSize * 2 + 3, el.Spec("Height") * 2)
-      Dim outerRectangle As New Rectangle(0 + el.Spec("BorderWidth") * 2, cornerSize - 2 + el.Spec("BorderWidth") * 2, _
-                                  el.Spec("Width") * 2, el.Spec("Height") * 2 - cornerSize * 2 + 3)
+      Dim innerRectangle As New Rectangle(cornerSize - 2 + _element.Spec("BorderWidth") * 2, 0 + _element.Spec("BorderWidth") * 2, _
+                                  _element.Spec("Width") * 2 - cornerSize * 2 + 3, _element.Spec("Height") * 2)
+      Dim outerRectangle As New Rectangle(0 + _element.Spec("BorderWidth") * 2, cornerSize - 2 + _element.Spec("BorderWidth") * 2, _
+                                  _element.Spec("Width") * 2, _element.Spec("Height") * 2 - cornerSize * 2 + 3)
       _elementGraphics.FillRectangle(backBrush, innerRectangle)
       _elementGraphics.FillRectangle(backBrush, outerRectangle)
-      el = Nothing
     Else
-      Dim el As element = Me._element
-      Dim outerRectangle As New Rectangle(el.Spec("BorderWidth") * 2, el.Spec("BorderWidth") * 2, _
-                                               el.Spec("Width") * 2, el.Spec("Height") * 2)
+      Dim outerRectangle As New Rectangle(_element.Spec("BorderWidth") * 2, _element.Spec("BorderWidth") * 2, _
+                                               _element.Spec("Width") * 2, _element.Spec("Height") * 2)
       ' Text elements are filled only when they have parsed text; other types are always filled.
       If _element.Spec("ElementType") = "text" Then
         If _element.ParsedString IsNot Nothing Then
@@ -403,7 +394,6 @@ Public Class Drawing
       Else
         _elementGraphics.FillRectangle(backBrush, outerRectangle)
       End If
-      el = Nothing
     End If
 
   End Sub
@@ -543,8 +533,8 @@ Public Class Drawing
     _elementBitMap.Dispose()
     _elementBitMap = bitmapForCrop
 
-    Dim rectange As New Rectangle(0, 0, _elementBitMap.Width, 100)
-    _elementBitMap = _elementBitMap.Clone(rectange, Imaging.PixelFormat.Undefined)
+    Dim cropRectangle As New Rectangle(0, 0, _elementBitMap.Width, 100)
+    _elementBitMap = _elementBitMap.Clone(cropRectangle, Imaging.PixelFormat.Undefined)
     bitmapForCrop.Dispose()
 
   End Sub
@@ -613,7 +603,7 @@ Public Class Drawing
     'Calculate the check digit
     If s.All(Function(ch) ch >= "0"c And ch <= "9"c) Then
       'Numeric barcodes are checksummed by adding the value of each digit
-      Dim a, b As Integer
+      Dim a As Integer
       ' Digits have the same value as their charMap index, so this path gives the same sum as the
       ' map lookup.
       For a = 1 To s.Length
@@ -621,7 +611,7 @@ Public Class Drawing
       Next
     Else
       'Alphanumeric barcodes are checksummed by adding the position of each character in the character map
-      Dim a, b, c As Integer
+      Dim b, c As Integer
       Dim currentChar As String
       For b = 1 To s.Length
         currentChar = Mid(s, b, 1)
@@ -1024,10 +1014,10 @@ Public Class Drawing
           Else
             trimmedWidth = i + 8
           End If
-          Dim trimRectange As New Rectangle(0, 0, _
+          Dim trimRectangle As New Rectangle(0, 0, _
                                              trimmedWidth, bitmap.Height)
 
-          bitmap = bitmap.Clone(trimRectange, bitmap.PixelFormat)
+          bitmap = bitmap.Clone(trimRectangle, bitmap.PixelFormat)
 
           Return bitmap
         End If

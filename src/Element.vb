@@ -212,10 +212,10 @@ Public Class element
         End If
 
 
-        ' Columns tagged 13 are right-aligned by padding to MaxInputLength, so offsets count
+        ' Right-justified columns are right-aligned by padding to MaxInputLength, so offsets count
         ' from a fixed width. With width 6, "42" becomes "    42", and offset 4, length 2
         ' gives "42".
-        If _data.DataGridView.Columns(Spec("DataFieldNo")).Tag = 13 Then
+        If _data.DataGridView.Columns(Spec("DataFieldNo")).Tag = Design.TypeOfField.RightJustified Then
 
             sourceString = Microsoft.VisualBasic.Trim(sourceString).PadLeft(_data.DataGridView.Columns(Spec("DataFieldNo")).MaxInputLength, " ")
             'added to correct for blank position overrun
@@ -321,7 +321,7 @@ Public Class element
 
             Case "Direct"
                 tempString = sourceString
-                If IsNumeric((tempString)) Then
+                If IsNumeric(tempString) Then
                     ' Direct index n reads IndexValue n + 1, so "5" reads row 6.
                     rowArray = _colorMap.Select("IndexValue=" & CInt(tempString) + 1 & " AND [ColorType]='" & _colorType & "'")
                 End If

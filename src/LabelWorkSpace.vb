@@ -86,7 +86,7 @@ Public Class LabelWorkSpace
             ' A column change redraws only after a data row has been given through LabelData.
             If _labelData Is Nothing Then Exit Property
             Me.CreateLabel()
-                Me.FindRegion()
+            Me.FindRegion()
             Me.DrawDesignLabel(False)
         End Set
 
@@ -150,7 +150,7 @@ Public Class LabelWorkSpace
             ' Get the element render
             b = el(_changedColIndex, Not _currentRow = _lastRow)
 
-            Dim offset As Double = GetFontVertOffeset(el)
+            Dim offset As Double = GetFontVertOffset(el)
             ' p has no initializer, so VB does not reset it on each pass. When no case below
             ' assigns it (for example a rotation of 90 or a TextAlignment of 3), it keeps the
             ' previous element's position; for the first element it is (0,0).
@@ -316,7 +316,7 @@ Public Class LabelWorkSpace
                 ' can identify selected elements later on and handle
                 ' events that occur in this portion of the bitmap
 
-            _region = New ElementRegion(p, b, el)
+                _region = New ElementRegion(p, b, el)
                 _elementRegions.Add(_region)
 
 
@@ -390,7 +390,7 @@ Public Class LabelWorkSpace
         ' Scaling by 0.2 turns the 5000x1000 print bitmap into a 1000x200 preview, so one spec
         ' unit is 0.4 preview pixels.
         If _designSizeLabelBitMap IsNot Nothing Then _designSizeLabelBitMap.Dispose()
-        _designSizeLabelBitMap = New Bitmap(CInt(bitmap.Width * 0.2), CInt(bitmap.Height * 0.2))
+        _designSizeLabelBitMap = New Bitmap(CInt(bitmap.Width * DESIGN_RATIO), CInt(bitmap.Height * DESIGN_RATIO))
         Dim g As Graphics = Graphics.FromImage(_designSizeLabelBitMap)
         g.DrawImage(_printSizeLabelBitMap, 0, 0, _designSizeLabelBitMap.Width, _designSizeLabelBitMap.Height)
         g.Dispose()
@@ -418,7 +418,7 @@ Public Class LabelWorkSpace
     ''' <summary>
     ''' vertical offset of rotated text, depending on the element's font
     ''' </summary>
-    Private Function GetFontVertOffeset(ByVal el As element) As Double
+    Private Function GetFontVertOffset(ByVal el As element) As Double
         Dim offset As Double
         If el.Font Is Nothing Then
             offset = 0
@@ -460,12 +460,8 @@ Public Class LabelWorkSpace
         _elements = New List(Of element)
         Me.Cursor = Cursors.WaitCursor
         ' Get the data Table from the DB as the design table
-        Dim dtd As New DataTable
         ' The service's table becomes the working table; every edit below goes to this instance.
-        dtd = Common._service.GetDesignElements(designID)
-
-        ' Retrieve a deep copy of the table from the server
-        _elementTable = dtd
+        _elementTable = Common._service.GetDesignElements(designID)
 
         ' Create a copy of the original data to refer back to, before server optimizations have been done
         _originalElementTable = _elementTable.Copy
@@ -668,13 +664,12 @@ Public Class LabelWorkSpace
         Dim m As Integer = _elementRegions.Count - 1
         Do While (m >= 0)
             Dim r As ElementRegion = _elementRegions(m)
-            Dim p2 As New Point(_mouseDown.X, _mouseDown.Y)
 
             ' If the point was inside this region, set the
             ' active region to be this region and redraw, breaking
             ' out of the loop.  Else, set active region to nothing
             ' and redraw
-            If Not r.GetActiveElementID(p2) = 0 Then
+            If Not r.GetActiveElementID(_mouseDown) = 0 Then
                 _activeRegion = _elementRegions(m)
                 RaiseEvent LabelPanelClicked(_activeRegion.Element)
                 Exit Sub
@@ -800,7 +795,7 @@ Public Class LabelWorkSpace
         End Select
 
         ' Update the active region to the element's new location
-        _activeRegion.Rectangle = New Rectangle((_activeRegion.Element.Spec("Left") * 0.2) * 2, ((_activeRegion.Element.Spec("Top") * 0.2) * 2) - 1, (_activeRegion.Element(-1, True).Width) * 0.2, (_activeRegion.Element(-1, True).Height) * 0.2)
+        _activeRegion.Rectangle = New Rectangle((_activeRegion.Element.Spec("Left") * DESIGN_RATIO) * 2, ((_activeRegion.Element.Spec("Top") * DESIGN_RATIO) * 2) - 1, (_activeRegion.Element(-1, True).Width) * DESIGN_RATIO, (_activeRegion.Element(-1, True).Height) * DESIGN_RATIO)
 
         ' CreateLabel rebuilds _elementRegions, so _activeRegion no longer refers to one of the
         ' new regions and FindRegion is not called.

@@ -110,11 +110,11 @@ Public Class LabelPrint
     If _stock("Portrait") Then
       ' The preview scale is 0.13 px per tenth-millimetre. For example, a width of 2100 gives 273
       ' px. Landscape stock swaps the two sides.
-      pbPrint.Width = _stock("PageWidth") * 0.065 * 2
-      pbPrint.Height = _stock("PageHeight") * 0.065 * 2
+      pbPrint.Width = _stock("PageWidth") * PRINT_PREVIEW_RATIO * 2
+      pbPrint.Height = _stock("PageHeight") * PRINT_PREVIEW_RATIO * 2
     Else
-      pbPrint.Width = _stock("PageHeight") * 0.065 * 2
-      pbPrint.Height = _stock("PageWidth") * 0.065 * 2
+      pbPrint.Width = _stock("PageHeight") * PRINT_PREVIEW_RATIO * 2
+      pbPrint.Height = _stock("PageWidth") * PRINT_PREVIEW_RATIO * 2
     End If
 
     chkLabelOutlines.Checked = ReadSetting("PrintOutline" & _designID.ToString(), False)
@@ -255,7 +255,7 @@ Public Class LabelPrint
       ' The sheet has 2 px per tenth-millimetre, so 0.065 gives the same 0.13 px per
       ' tenth-millimetre used by pbPrint and the preview outlines. For example, 1250 px becomes 81
       ' px.
-      Dim layoutScaleBmp As New Bitmap(CInt(bmp.Width * 0.065), CInt(bmp.Height * 0.065))
+      Dim layoutScaleBmp As New Bitmap(CInt(bmp.Width * PRINT_PREVIEW_RATIO), CInt(bmp.Height * PRINT_PREVIEW_RATIO))
       Dim layoutGraphics As Graphics = Graphics.FromImage(layoutScaleBmp)
       layoutGraphics.DrawImage(bmp, 0, 0, _
                 layoutScaleBmp.Width + 1, _
@@ -401,11 +401,11 @@ Public Class LabelPrint
     ' 150 and 200 are the sheet's base position in tenths of a millimetre. For example, top 0
     ' gives 150*0.13 = 19.5, which rounds to 20 px. The offsets move the preview box, not the
     ' image.
-    pbPrint.Top = Fix(CInt(nupTop.Value) * 2.0 + 150) * 0.065 * 2
+    pbPrint.Top = Fix(CInt(nupTop.Value) * 2.0 + 150) * PRINT_PREVIEW_RATIO * 2
   End Sub
 
   Private Sub nupLeft_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles nupLeft.ValueChanged
-    pbPrint.Left = Fix(CInt(nupLeft.Value) * 2.0 + 200) * 0.065 * 2
+    pbPrint.Left = Fix(CInt(nupLeft.Value) * 2.0 + 200) * PRINT_PREVIEW_RATIO * 2
   End Sub
 
 #End Region
@@ -420,7 +420,7 @@ Public Class LabelPrint
 
     If _halfSheets.Count = 0 Then Exit Sub
 
-    e.Graphics.DrawImage(_halfSheets(0), CInt(CInt(_stock("LeftMargin")) * 0.065 * 2), CInt(CInt(_stock("TopMargin")) * 0.065 * 2))
+    e.Graphics.DrawImage(_halfSheets(0), CInt(CInt(_stock("LeftMargin")) * PRINT_PREVIEW_RATIO * 2), CInt(CInt(_stock("TopMargin")) * PRINT_PREVIEW_RATIO * 2))
 
     DrawLabelOutlines(e.Graphics, "preview")
   End Sub

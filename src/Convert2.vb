@@ -48,8 +48,8 @@ Public Class Convert2
 
                         ' A separate instance is used so that Convert does not overwrite this
                         ' instance's _path and design fields.
-                        Dim c2 As New Convert2
-                        Dim cid As Integer = c2.Convert(customerID, _path & "\" & designFileName)
+                        Dim designConverter As New Convert2
+                        Dim cid As Integer = designConverter.Convert(customerID, _path & "\" & designFileName)
                         ' A design missing from the folder is not converted and joins no set.
                         If cid = 0 Then Continue For
 
@@ -69,23 +69,23 @@ Public Class Convert2
                         End If
 
 
-                        Dim cmd3 As SqlCommand = New SqlClient.SqlCommand
-                        cmd3.CommandText = "INSERT INTO MulLabel ([MulID], [DesignID]) VALUES (@MulID, @DesignID)"
-                        cmd3.Parameters.AddWithValue("@MulID", mulID)
-                        cmd3.Parameters.AddWithValue("@DesignID", cid)
-                        cmd3.Connection = _cn
+                        Dim cmdMulLabel As SqlCommand = New SqlClient.SqlCommand
+                        cmdMulLabel.CommandText = "INSERT INTO MulLabel ([MulID], [DesignID]) VALUES (@MulID, @DesignID)"
+                        cmdMulLabel.Parameters.AddWithValue("@MulID", mulID)
+                        cmdMulLabel.Parameters.AddWithValue("@DesignID", cid)
+                        cmdMulLabel.Connection = _cn
                         _cn.Open()
-                        cmd3.ExecuteNonQuery()
+                        cmdMulLabel.ExecuteNonQuery()
                         _cn.Close()
 
                         ' The fifth listed design is marked as a child of the set.
                         If lpcount = 5 Then
-                            Dim cmd4 As SqlCommand = New SqlClient.SqlCommand
-                            cmd4.CommandText = "UPDATE Design SET IsMulChild=1 WHERE DesignID=@DesignID"
-                            cmd4.Parameters.AddWithValue("@DesignID", cid)
-                            cmd4.Connection = _cn
+                            Dim cmdMulChild As SqlCommand = New SqlClient.SqlCommand
+                            cmdMulChild.CommandText = "UPDATE Design SET IsMulChild=1 WHERE DesignID=@DesignID"
+                            cmdMulChild.Parameters.AddWithValue("@DesignID", cid)
+                            cmdMulChild.Connection = _cn
                             _cn.Open()
-                            cmd4.ExecuteNonQuery()
+                            cmdMulChild.ExecuteNonQuery()
                             _cn.Close()
                         End If
                     End If
@@ -387,7 +387,7 @@ Public Class Convert2
     ''' </summary>
     Private Sub SetElementSQL(ByVal data As String, ByVal col As DataColumn)
         Dim sqlWrite As New SQLWriter
-        sqlWrite.Social = IIf(CInt(Mid(data, 21, 2)) = 10, True, False)
+        sqlWrite.Social = CInt(Mid(data, 21, 2)) = 10
         If col.DataType.ToString = "System.DateTime" Then
             Select Case CInt(Mid(data, 29, 2))
                 Case 0
@@ -449,13 +449,13 @@ Public Class Convert2
             ' becomes 1.
             sqlWrite.ParseStartingPoint = r.Item("DataOffSet") + 1
             sqlWrite.ParseLength = r.Item("DataLength")
-            Dim cmd2 As New SqlClient.SqlCommand
-            cmd2.Connection = _cn
-            cmd2.CommandText = "UPDATE Element SET ColumnSQL=@SQL WHERE [DesignID]=@DesignID AND [ElementID]=@ElementID"
-            cmd2.Parameters.AddWithValue("@DesignID", _convertDesignID)
-            cmd2.Parameters.AddWithValue("@ElementID", r.Item("ElementID"))
-            cmd2.Parameters.AddWithValue("@SQL", sqlWrite.SQL)
-            cmd2.ExecuteNonQuery()
+            Dim cmdUpdate As New SqlClient.SqlCommand
+            cmdUpdate.Connection = _cn
+            cmdUpdate.CommandText = "UPDATE Element SET ColumnSQL=@SQL WHERE [DesignID]=@DesignID AND [ElementID]=@ElementID"
+            cmdUpdate.Parameters.AddWithValue("@DesignID", _convertDesignID)
+            cmdUpdate.Parameters.AddWithValue("@ElementID", r.Item("ElementID"))
+            cmdUpdate.Parameters.AddWithValue("@SQL", sqlWrite.SQL)
+            cmdUpdate.ExecuteNonQuery()
         Next
         _cn.Close()
 
@@ -490,7 +490,7 @@ Public Class Convert2
     Private Sub ProcessDefinitionFile()
         Dim baseToken As String = ""
         Dim comment As String = ""
-        Dim _reader As StreamReader = My.Computer.FileSystem.OpenTextFileReader(_path & _convertDesignName & ".def")
+        Dim reader As StreamReader = My.Computer.FileSystem.OpenTextFileReader(_path & _convertDesignName & ".def")
         ' A .rectangle directly after a .codedrectangle continues the same box instead of starting
         ' another one. The flag is cleared by every .rectangle.
         Dim lastRectanglesType As Boolean
@@ -500,8 +500,8 @@ Public Class Convert2
         ' side persists across elements until the next "side" line. "extended" values for sides
         ' outside 1-4 are dropped.
         Dim side As Integer = 0
-        Do While Not _reader.EndOfStream
-            Dim line As String = Replace(_reader.ReadLine(), vbTab, " ")
+        Do While Not reader.EndOfStream
+            Dim line As String = Replace(reader.ReadLine(), vbTab, " ")
             If Not line Is Nothing AndAlso line.Length > 0 Then
                 If Mid(line, 1, 1) = "." Then
                     ' Every dot line clears the section prefix, and only .bitmap, .line, .border,
@@ -737,22 +737,21 @@ Public Class Convert2
                 End If
             End If
         Loop
-        _reader.Close()
+        reader.Close()
         ' The element still open at the end of the file is queued here, because no further header
         ' follows it.
         conversionElements.Add(conversionElement)
-        Dim data As String = ""
         For Each fEl As ConversionElement In conversionElements
-            Dim cmd3 As New SqlCommand
-            cmd3.Connection = _cn
-            cmd3.CommandText = fEl.InsertStatement
+            Dim cmd As New SqlCommand
+            cmd.Connection = _cn
+            cmd.CommandText = fEl.InsertStatement
             ' @Picture is supplied only when the bitmap file exists at the path as read.
             If File.Exists(fEl.BitmapPath) Then
                 Dim rawBitmap() As Byte = GetElementBitMap(fEl.BitmapPath)
-                cmd3.Parameters.AddWithValue("@Picture", rawBitmap)
+                cmd.Parameters.AddWithValue("@Picture", rawBitmap)
             End If
             _cn.Open()
-            cmd3.ExecuteNonQuery()
+            cmd.ExecuteNonQuery()
             _cn.Close()
         Next
     End Sub

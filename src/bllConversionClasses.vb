@@ -172,8 +172,6 @@ Public Class ConversionElement
         Get
             Dim str As New StringBuilder
 
-            str.Clear()
-
             str.Append("INSERT INTO [Element] (")
 
             str.Append("[DesignID],")

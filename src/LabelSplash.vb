@@ -165,19 +165,19 @@ Public Class LabelSplash
     Private Sub LoadOtherControls()
         '--------------------------Setup top right tool box ------------------------------------------
         If _contactInfo("SecurityLevel") > 0 Then
-            Dim pic As New Button
-            pic.Image = My.Resources.Tools
-            pic.Size = New Size(40, 40)
-            pic.BackColor = Color.Transparent
-            pic.FlatStyle = FlatStyle.Flat
+            Dim toolButton As New Button
+            toolButton.Image = My.Resources.Tools
+            toolButton.Size = New Size(40, 40)
+            toolButton.BackColor = Color.Transparent
+            toolButton.FlatStyle = FlatStyle.Flat
             ' The 40 px button sits 6 px from the right edge, measured once at load time.
-            pic.Location = New Point(Me.Width - 46, 6)
-            pic.FlatAppearance.BorderSize = 0
-            pic.FlatAppearance.MouseOverBackColor = Color.Transparent
-            pic.Cursor = Cursors.Hand
-            Me.Controls.Add(pic)
-            AddHandler pic.Click, AddressOf ToolBox_Click
-            pic.BringToFront()
+            toolButton.Location = New Point(Me.Width - 46, 6)
+            toolButton.FlatAppearance.BorderSize = 0
+            toolButton.FlatAppearance.MouseOverBackColor = Color.Transparent
+            toolButton.Cursor = Cursors.Hand
+            Me.Controls.Add(toolButton)
+            AddHandler toolButton.Click, AddressOf ToolBox_Click
+            toolButton.BringToFront()
         End If
         Me.Invalidate()
     End Sub

@@ -603,20 +603,20 @@ Public Class LabelPrint
   End Sub
 
   Private Sub DrawPrinterGrid(ByVal e As PaintEventArgs)
-    Dim td As New Pen(Color.WhiteSmoke) 'Printer's thread width
+    Dim threadPen As New Pen(Color.WhiteSmoke) 'Printer's thread width
     Dim x As Integer, y As Integer
-    td.DashStyle = Drawing2D.DashStyle.Dot 'Set Dash Style
+    threadPen.DashStyle = Drawing2D.DashStyle.Dot 'Set Dash Style
 
     For x = 0 To panPrintArea.Width Step 10 'Draw Print Thread Grid
-      e.Graphics.DrawLine(td,
+      e.Graphics.DrawLine(threadPen,
                          x, 0, x, panPrintArea.Height)
     Next x
 
     For y = 0 To panPrintArea.Height Step 10
-      e.Graphics.DrawLine(td,
+      e.Graphics.DrawLine(threadPen,
                          0, y, panPrintArea.Width, y)
     Next y
-    td.Dispose()
+    threadPen.Dispose()
 
   End Sub
 

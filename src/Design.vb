@@ -909,6 +909,9 @@ Public Class Design
         DrawTotals()
     End Sub
     Private Sub DataGridView1_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DataGridView1.MouseClick
+        ' Mono gives the page its focus back after a dialog only through a window manager, and a
+        ' click in a grid of an unfocused page does not focus it, so typed keys would go nowhere.
+        If Not DataGridView1.ContainsFocus Then DataGridView1.Focus()
         ' A row-header click raises MouseClick, and on .NET RowHeaderMouseClick as well (Mono never
         ' raises that one), so it reaches the header handler from here alone.
         Dim hit As DataGridView.HitTestInfo = DataGridView1.HitTest(e.X, e.Y)

@@ -45,11 +45,12 @@ Public Class LabelWorkSpace
     Public Sub LabelData(ByVal rowIndex As Integer, ByVal row As DataGridViewRow)
         _labelData = row
         _currentRow = rowIndex
-        ' An empty or new grid row shows the placeholder text instead of a label, and _lastRow is
-        ' left unchanged.
+        ' An empty or new grid row shows the placeholder text instead of a label. The row typed
+        ' next, even at the index last shown (as after Clear), is then drawn anew.
         If _labelData Is Nothing OrElse _labelData.IsNewRow Then
             LabelPanel1.BackgroundImage = Nothing
             lblNewRow.Visible = True
+            _lastRow = -1
         Else
             Me.CreateLabel()
             ' This re-runs hit testing at the last stored click point, so the element under that

@@ -39,19 +39,29 @@ Module ToolsTests
         Return csv
     End Function
 
-    Public Sub DataFileIsConnectedReadOnlyFromAnyRow()
+    Public Sub DataFileIsConnectedReadOnlyFromAnyRowAndUnconnectedForTyping()
         Directory.CreateDirectory(Common._localDataPath)
         File.WriteAllLines(Common._localDataPath & "1.dat", {"SMITH~John", "JONES~Bob", "ZIMMER~Zoe"})
         Dim design As Design = DesignTests.Open(SignIn(2, 1001), 1)
-        Click(design.DataGridView1, DesignTests.Cell(design.DataGridView1, 1, 2))
+        Dim grid As DataGridView = design.DataGridView1
+        Click(grid, DesignTests.Cell(grid, 1, 2))
         design.OpenFileDialog1.FileName = Charts()
         Answer("Open", "Yes")
         design.butConnect.PerformClick()
-        Equal("Ann, Jr.", design.DataGridView1.Rows(0).Cells(1).Value, "quoted comma kept")
-        Equal(3, design.DataGridView1.RowCount, "header row skipped")
-        Check(design.DataGridView1.ReadOnly AndAlso design.butConnect.Text = "Unconnect", "connected read-only")
-        Dim a As DataRow = Common._colorMap.Select("ColorType='Letter' AND MatchString='A'")(0)
-        Equal(Color.FromArgb(a("BackColorR"), a("BackColorG"), a("BackColorB")).ToArgb, design.LabelWorkSpace1.PrintSizeLabelBitmap.GetPixel(80, 300).ToArgb, "preview of the file's first row")
+        Equal("Ann, Jr.", grid.Rows(0).Cells(1).Value, "quoted comma kept")
+        Equal(3, grid.RowCount, "header row skipped")
+        Check(grid.ReadOnly AndAlso design.butConnect.Text = "Unconnect", "connected read-only")
+        Dim letter = Function(c As String) Common._colorMap.Select("ColorType='Letter' AND MatchString='" & c & "'")(0)
+        Dim preview = Function(r As DataRow) Color.FromArgb(r("BackColorR"), r("BackColorG"), r("BackColorB")).ToArgb = design.LabelWorkSpace1.PrintSizeLabelBitmap.GetPixel(80, 300).ToArgb
+        Check(preview(letter("A")), "preview of the file's first row")
+        ' The file dialog has left the page without focus.
+        design.butConnect.PerformClick()
+        Click(grid, DesignTests.Cell(grid, 0, 0))
+        Press(grid.FindForm, Keys.W)
+        Type(grid.FindForm, "west")
+        Click(grid, DesignTests.Cell(grid, 1, 0))
+        Equal("WEST", grid.Rows(0).Cells(0).Value, "typed after Unconnect")
+        Check(preview(letter("W")), "preview of the typed row, not the file's")
     End Sub
 
     Public Sub ConnectedFileBelongsToItsDesign()

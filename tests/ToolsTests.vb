@@ -51,9 +51,8 @@ Module ToolsTests
         Equal("Ann, Jr.", grid.Rows(0).Cells(1).Value, "quoted comma kept")
         Equal(3, grid.RowCount, "header row skipped")
         Check(grid.ReadOnly AndAlso design.butConnect.Text = "Unconnect", "connected read-only")
-        Dim letter = Function(c As String) Common._colorMap.Select("ColorType='Letter' AND MatchString='" & c & "'")(0)
-        Dim preview = Function(r As DataRow) Color.FromArgb(r("BackColorR"), r("BackColorG"), r("BackColorB")).ToArgb = design.LabelWorkSpace1.PrintSizeLabelBitmap.GetPixel(80, 300).ToArgb
-        Check(preview(letter("A")), "preview of the file's first row")
+        Dim letterColor = Function(c As String) Common._colorMap.Select("ColorType='Letter' AND MatchString='" & c & "'").Select(Function(r) Color.FromArgb(r("BackColorR"), r("BackColorG"), r("BackColorB")).ToArgb).First
+        Equal(letterColor("A"), design.LabelWorkSpace1.PrintSizeLabelBitmap.GetPixel(80, 300).ToArgb, "preview of the file's first row")
         ' The file dialog has left the page without focus.
         design.butConnect.PerformClick()
         Click(grid, DesignTests.Cell(grid, 0, 0))
@@ -61,7 +60,7 @@ Module ToolsTests
         Type(grid.FindForm, "west")
         Click(grid, DesignTests.Cell(grid, 1, 0))
         Equal("WEST", grid.Rows(0).Cells(0).Value, "typed after Unconnect")
-        Check(preview(letter("W")), "preview of the typed row, not the file's")
+        Equal(letterColor("W"), design.LabelWorkSpace1.PrintSizeLabelBitmap.GetPixel(80, 300).ToArgb, "preview of the typed row, not the file's")
     End Sub
 
     Public Sub ConnectedFileBelongsToItsDesign()
